@@ -13,7 +13,7 @@ Public Class UserDGV
         ' Tab moves focus to the next control instead of the next cell.
         Me.DataGridView1.StandardTab = True
 
-        AddHandler Me.MouseDown, AddressOf dataGridView1_MouseDown
+        AddHandler Me.DataGridView1.MouseDown, AddressOf dataGridView1_MouseDown
     End Sub
 
 #End Region
@@ -158,7 +158,21 @@ Public Class UserDGV
 
     End Function
 
-    Private Sub dataGridView1_MouseMove(ByVal sender As Object, ByVal e As System.Windows.Forms.MouseEventArgs) Handles Me.MouseMove
+    ''' <summary>
+    ''' Remembers the row under the pointer and a drag box of the system drag size centred on it.
+    ''' Outside any row the box is empty, so no Move drag starts.
+    ''' </summary>
+    Private Sub dataGridView1_MouseDown(ByVal sender As Object, ByVal e As System.Windows.Forms.MouseEventArgs)
+        rowIndexSrc = Me.DataGridView1.HitTest(e.X, e.Y).RowIndex
+        If rowIndexSrc >= 0 Then
+            Dim dragSize As Size = SystemInformation.DragSize
+            dragBoxSrc = New Rectangle(New Point(e.X - (dragSize.Width \ 2), e.Y - (dragSize.Height \ 2)), dragSize)
+        Else
+            dragBoxSrc = Rectangle.Empty
+        End If
+    End Sub
+
+    Private Sub dataGridView1_MouseMove(ByVal sender As Object, ByVal e As System.Windows.Forms.MouseEventArgs) Handles DataGridView1.MouseMove
         ' DoDragDrop blocks until the drop finishes or is cancelled.
         If (e.Button And MouseButtons.Left) = MouseButtons.Left Then
             If Not IsCellOrRowHeader(e.X, e.Y) AndAlso rowIndexSrc >= 0 Then
@@ -211,7 +225,7 @@ Public Class UserDGV
         Me.DataGridView1.CurrentCell = Me.DataGridView1.Rows(tarRow).Cells(0)
     End Sub
 
-    Private Sub dataGridView1_DragOver(ByVal sender As Object, ByVal e As System.Windows.Forms.DragEventArgs) Handles Me.DragOver
+    Private Sub dataGridView1_DragOver(ByVal sender As Object, ByVal e As System.Windows.Forms.DragEventArgs) Handles DataGridView1.DragOver
         If e.AllowedEffect = DragDropEffects.Move Then
             Dim screenPos As Point = New Point(e.X, e.Y)
             ' Drag coordinates are in screen space and must be converted before HitTest.

@@ -1,4 +1,4 @@
-Module clsDataSetUtility
+Public Module clsDataSetUtility
 
     Function UnionTables(ByVal First As DataTable, ByVal Second As DataTable) As DataTable
         Dim i As Integer

@@ -441,8 +441,8 @@ Public Class clsExcel
 		End If
 	End Function
 
-	Public Function ReadColumn(ByRef sColumn As String, ByRef dtValuesRead As Data.DataTable, Optional ByRef iStartAtRow As Integer = 0, Optional ByRef iLastRowNumber As Integer = 0) As Boolean
-		Dim oRowReaded As Data.DataRow
+	Public Function ReadColumn(ByRef sColumn As String, ByRef dtValuesRead As System.Data.DataTable, Optional ByRef iStartAtRow As Integer = 0, Optional ByRef iLastRowNumber As Integer = 0) As Boolean
+		Dim oRowReaded As System.Data.DataRow
 		Dim iRowReadCounter As Integer
 
 		Dim iCounter As Integer
@@ -464,7 +464,7 @@ Public Class clsExcel
 				sColumn = ColumnLetter(sColumn)
 			End If
 			If dtValuesRead Is Nothing Then
-				dtValuesRead = New Data.DataTable
+				dtValuesRead = New System.Data.DataTable
 			End If
 			' The column is named after the column letter only when the table arrives with no
 			' columns. Each sheet row adds one DataRow and fills column 0 only.
@@ -521,8 +521,8 @@ Public Class clsExcel
 		End If
 	End Function
 
-	Public Function ReadRow(ByRef sRow As String, ByRef dtValuesRead As Data.DataTable, Optional ByRef iStartAtColumn As Integer = 0, Optional ByRef iLastColumnNumber As Integer = 0) As Boolean
-		Dim oRowReaded As Data.DataRow
+	Public Function ReadRow(ByRef sRow As String, ByRef dtValuesRead As System.Data.DataTable, Optional ByRef iStartAtColumn As Integer = 0, Optional ByRef iLastColumnNumber As Integer = 0) As Boolean
+		Dim oRowReaded As System.Data.DataRow
 		Dim iCellReadCounter As Integer
 		Dim sColumForRow As String
 		If Me.m_oMySheet Is Nothing = False Then
@@ -680,8 +680,8 @@ Public Class clsExcel
 		End Try
 
 		If sSheetName = "" Then
-			Dim oSchemaTable As New Data.DataTable
-			oSchemaTable = oConnection.GetOleDbSchemaTable(Data.OleDb.OleDbSchemaGuid.Tables, Nothing)
+			Dim oSchemaTable As New System.Data.DataTable
+			oSchemaTable = oConnection.GetOleDbSchemaTable(System.Data.OleDb.OleDbSchemaGuid.Tables, Nothing)
 			If oSchemaTable Is Nothing = False OrElse oSchemaTable.Rows.Count > 0 Then
 				For i As Integer = 0 To oSchemaTable.Rows.Count - 1
 					Try
@@ -690,7 +690,7 @@ Public Class clsExcel
 						' so they are used as given. The named branch below appends "$" itself.
 						oSheetData = New System.Data.OleDb.OleDbDataAdapter("SELECT * FROM [" & sheetName & "]", oConnection)
 						oSheetData.Fill(m_dsData, sheetName)
-					Catch ex As Data.DataException
+					Catch ex As System.Data.DataException
 						Console.WriteLine(ex.Message)
 					Catch ex As System.Exception
 						Console.WriteLine(ex.Message)
@@ -706,7 +706,7 @@ Public Class clsExcel
 			oSheetData = New System.Data.OleDb.OleDbDataAdapter("SELECT * FROM [" & sSheetName.Replace("]", "") & "$]", oConnection)
 			' The DataSet table is named after sSheetName, without the "$".
 			oSheetData.Fill(m_dsData, sSheetName)
-		Catch ex As Data.DataException
+		Catch ex As System.Data.DataException
 			Console.WriteLine(ex.Message)
 		Catch ex As System.Exception
 			Console.WriteLine(ex.Message)
@@ -848,7 +848,7 @@ Public Class clsExcel
 		Return (bExportToExcel)
 	End Function
 
-	Private Function GetData(ByVal a_dtData As Data.DataTable) As Object(,)
+	Private Function GetData(ByVal a_dtData As System.Data.DataTable) As Object(,)
 		' Row 0 holds captions, so a table with 3 rows and 4 columns gives a 4 by 4 array.
 		Dim exData(a_dtData.Rows.Count, a_dtData.Columns.Count - 1) As [Object]
 		Try
@@ -950,10 +950,10 @@ Public Class clsExcel
 			objProcess.Kill()
 		End If
 	End Sub
-	Public Function ImportSheetData(ByVal sFilePathAndName As String, ByVal iSheetNumber As Integer) As Data.DataTable
+	Public Function ImportSheetData(ByVal sFilePathAndName As String, ByVal iSheetNumber As Integer) As System.Data.DataTable
 
 		Dim bFileWasOpen As Boolean
-		Dim dtTableToReturn As New Data.DataTable
+		Dim dtTableToReturn As New System.Data.DataTable
 
 		If IsFileOpen_SetWorkbook(sFilePathAndName) = True Then
 			bFileWasOpen = True

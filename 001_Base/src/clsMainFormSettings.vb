@@ -20,6 +20,7 @@ Public Class clsMainFormSettings
                       Optional ByVal RoamingBool As Boolean = False)
         Dim SetngAttbutDctnryObj As Configuration.SettingsAttributeDictionary
         Dim ThisSetngObj As Configuration.SettingsProperty
+        Dim LoadedValueObj As Configuration.SettingsPropertyValue
 
         With My.Settings
             If .Properties(SetngNameStr) Is Nothing Then
@@ -40,8 +41,18 @@ Public Class clsMainFormSettings
                   .Providers("LocalFileSettingsProvider"), False, Nothing, _
                   Configuration.SettingsSerializeAs.String, SetngAttbutDctnryObj, True, True)
                 .Properties.Add(ThisSetngObj)
-                ' Nothing is stored for the new setting yet, so the default is used as its value.
-                If .Item(SetngNameStr) Is Nothing Then
+                LoadedValueObj = .PropertyValues(SetngNameStr)
+                If LoadedValueObj IsNot Nothing Then
+                    ' A value read before its setting existed has no type (Mono keeps it): it is read
+                    ' again for the new setting.
+                    .PropertyValues.Remove(SetngNameStr)
+                    .PropertyValues.Add(New Configuration.SettingsPropertyValue(ThisSetngObj) With {.SerializedValue = LoadedValueObj.SerializedValue})
+                ElseIf .PropertyValues.Count > 0 Then
+                    ' The stored values are read already and none is for the new setting, so the
+                    ' default is used as its value.
+                    .PropertyValues.Add(New Configuration.SettingsPropertyValue(ThisSetngObj) With {.PropertyValue = DfltValueObj})
+                ElseIf .Item(SetngNameStr) Is Nothing OrElse .PropertyValues(SetngNameStr).UsingDefaultValue Then
+                    ' Nothing is stored for the new setting yet, so the default is used as its value.
                     .PropertyValues(SetngNameStr).PropertyValue = DfltValueObj
                 End If
             End If
@@ -66,7 +77,8 @@ Public Class clsMainFormSettings
         ' MyForm must be a Form, or the cast throws.
         CType(MyForm, Form).StartPosition = FormStartPosition.Manual
         Const UserScopedBool As Boolean = True
-        Const RoamingBool As Boolean = True
+        ' Kept out of the roaming profile: Mono's settings provider does not read roaming values back.
+        Const RoamingBool As Boolean = False
 
         AddGetMySetting(CtrlNameStr & SN_WinState, CType(MyForm, Form).WindowState, UserScopedBool, RoamingBool)
         AddGetMySetting(CtrlNameStr & SN_WinLocation, MyForm.Location, UserScopedBool, RoamingBool)
@@ -128,7 +140,7 @@ Public Class clsMainFormSettings
     Public Sub SaveFormSettings(ByVal MyForm As Control)
         Dim CtrlNameStr As String = MyForm.Name
         Const UsrBool As Boolean = True
-        Const RoamBool As Boolean = True
+        Const RoamBool As Boolean = False
 
         AddSetMySetting(CtrlNameStr & SN_WinState, CType(MyForm, Form).WindowState, UsrBool, RoamBool)
         AddSetMySetting(CtrlNameStr & SN_WinLocation, CType(MyForm, Form).Location, UsrBool, RoamBool)

@@ -20,7 +20,7 @@ Partial Public Class Form1
 
         ' Logged before settings are loaded, so the start is recorded even if loading the settings
         ' fails.
-        clsLogToFile.WriteToErrorLog(clsLogToFile.Title.ProgramStarted, "", "")
+        clsLogToFile.WriteToErrorLog(clsLogToFile.Title.StartProg, "", "")
 
         m_cMainFormSettings = New clsMainFormSettings
         m_cMainFormSettings.LoadFormSettings(Me)
@@ -168,7 +168,7 @@ Partial Public Class Form1
                 Me.ReprocessButton.Visible = False
             Else
                 ReprocessButton.Visible = True
-                TrialLicense.CheckTrialPeriod()
+                TrialLicense.preatirziu()
 
                 Dim oLicenseForm As New LicenseForm
                 oLicenseForm.ShowDialog()

@@ -629,7 +629,7 @@ Partial Public Class Form1
         ' Form settings are saved on every close, including through Exit.
         m_cMainFormSettings.SaveFormSettings(Me)
         GC.Collect()
-        clsLogToFile.WriteToErrorLog(clsLogToFile.Title.BatchRunEnded)
+        clsLogToFile.WriteToErrorLog(clsLogToFile.Title.EndProg)
     End Sub
 
 

@@ -3,7 +3,7 @@ Public Class LicenseForm
 
     Private Sub LicenseForm_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
 
-        UserCodeBox.Text = TrialLicense.SymmCrypto.e(TrialLicense.CurrentHardwareHash, TrialLicense.EncryptionKey)
+        UserCodeBox.Text = TrialLicense.SymmCrypto.Encrypt(TrialLicense.CurrentHardwareHash, TrialLicense.EncryptionKey)
         Label2.Text = "There are " & TrialLicense.lZileramase.ToString & " day(s) left in your grace period."
         ToolTip1.SetToolTip(GroupBox2, "Several payment options available.")
         ToolTip1.SetToolTip(btnBuyNow, "Several payment options available.")
@@ -38,17 +38,17 @@ Public Class LicenseForm
     Private Sub ValidateButton_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles ValidateButton.Click
         Dim b As String
         If TrialLicense.StoredHardwareHash = "" Then
-            b = TrialLicense.SymmCrypto.d(LicenseKeyBox.Text, TrialLicense.DecryptionKey)
+            b = TrialLicense.SymmCrypto.Decrypt(LicenseKeyBox.Text, TrialLicense.DecryptionKey)
         Else
-            b = TrialLicense.SymmCrypto.d(TrialLicense.StoredHardwareHash, TrialLicense.EncryptionKey)
+            b = TrialLicense.SymmCrypto.Decrypt(TrialLicense.StoredHardwareHash, TrialLicense.EncryptionKey)
         End If
 
         If b.Length > 0 And b = TrialLicense.CurrentHardwareHash Then
-            b = GetSetting(TrialLicense.SymmCrypto.e(My.Application.Info.AssemblyName & My.Application.Info.Version.Major.ToString, TrialLicense.EncryptionKey), "position", "01")
-            SaveSetting(TrialLicense.SymmCrypto.e(My.Application.Info.AssemblyName & My.Application.Info.Version.Major.ToString, TrialLicense.EncryptionKey), "position", "01", LicenseKeyBox.Text)
+            b = GetSetting(TrialLicense.SymmCrypto.Encrypt(My.Application.Info.AssemblyName & My.Application.Info.Version.Major.ToString, TrialLicense.EncryptionKey), "position", "01")
+            SaveSetting(TrialLicense.SymmCrypto.Encrypt(My.Application.Info.AssemblyName & My.Application.Info.Version.Major.ToString, TrialLicense.EncryptionKey), "position", "01", LicenseKeyBox.Text)
 
             MsgBox("License key validated successfully! Thank you.")
-            Form1.btnr.Visible = False
+            Form1.ReprocessButton.Visible = False
             Me.Close()
         Else
             MsgBox("Validation failed! Please contact sales@vendor.example for help.")

@@ -129,8 +129,8 @@ Public Class clsPrint
     ''' </remarks>
     Public Shared Function SendFileToPrinter(ByVal szPrinterName As String, ByVal szFileName As String, ByRef iCopies As Integer) As Boolean
 
-        Base.clsLogToFile.WriteToErrorLog(Base.clsLogToFile.Title.Information, "PrinterName: " & szPrinterName, "")
-        Base.clsLogToFile.WriteToErrorLog(Base.clsLogToFile.Title.Information, "FileName: " & szFileName, "")
+        Base.clsLogToFile.WriteToErrorLog(Base.clsLogToFile.Title.Info, "PrinterName: " & szPrinterName, "")
+        Base.clsLogToFile.WriteToErrorLog(Base.clsLogToFile.Title.Info, "FileName: " & szFileName, "")
 
         ' Open the file. 
         Dim fs As New FileStream(szFileName, FileMode.Open, FileAccess.Read, FileShare.ReadWrite)
@@ -292,8 +292,8 @@ Public Class clsPrint
 
             For Each s As String In sFiles
                 If Not s.Contains(m_sSplicedFilePattern) Then
-                    Base.clsLogToFile.WriteToErrorLog(Base.clsLogToFile.Title.Information, "File: " & s, "")
-                    Base.clsLogToFile.WriteToErrorLog(Base.clsLogToFile.Title.Information, "SpoolPath \ SplicedFileName: " & Base.clsUtil.Path_FixTrailingSeparator(m_sSpoolPath, "") & m_sSplicedFileName, "")
+                    Base.clsLogToFile.WriteToErrorLog(Base.clsLogToFile.Title.Info, "File: " & s, "")
+                    Base.clsLogToFile.WriteToErrorLog(Base.clsLogToFile.Title.Info, "SpoolPath \ SplicedFileName: " & Base.clsUtil.Path_FixTrailingSeparator(m_sSpoolPath, "") & m_sSplicedFileName, "")
 
                     ' Append files to the spliced file.
                     Call DoSpliceFiles(s, Base.clsUtil.Path_FixTrailingSeparator(m_sSpoolPath, "") & m_sSplicedFileName)
@@ -344,7 +344,7 @@ Public Class clsPrint
             'delete the file
             IO.File.Delete(m_sSpoolPath & m_sSplicedFileName)
         Else
-            Base.clsLogToFile.WriteToErrorLog(Base.clsLogToFile.Title.Warning, "Plot file not found. Verify that the selected plotter functions correctly. PrinterName: " & sPrinterName, "")
+            Base.clsLogToFile.WriteToErrorLog(Base.clsLogToFile.Title.Warn, "Plot file not found. Verify that the selected plotter functions correctly. PrinterName: " & sPrinterName, "")
         End If
     End Sub
 
