@@ -1096,15 +1096,15 @@ Public Class clsExcel
 		System.GC.Collect()
 		System.GC.WaitForPendingFinalizers()
 
-		' Sheet, workbook and application are released child before parent.
-		If m_oMySheet Is Nothing = False Then
+		' Sheet, workbook and application are released child before parent, where they are COM objects.
+		If m_oMySheet Is Nothing = False AndAlso Marshal.IsComObject(m_oMySheet) Then
 			System.Runtime.InteropServices.Marshal.ReleaseComObject(m_oMySheet)
 		End If
 
-		If m_oMyWorkBook Is Nothing = False Then
+		If m_oMyWorkBook Is Nothing = False AndAlso Marshal.IsComObject(m_oMyWorkBook) Then
 			System.Runtime.InteropServices.Marshal.ReleaseComObject(m_oMyWorkBook)
 		End If
-		If Not m_oExcelApp Is Nothing Then
+		If Not m_oExcelApp Is Nothing AndAlso Marshal.IsComObject(m_oExcelApp) Then
 			System.Runtime.InteropServices.Marshal.ReleaseComObject(m_oExcelApp)
 		End If
 

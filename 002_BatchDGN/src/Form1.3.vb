@@ -442,6 +442,13 @@ Partial Public Class Form1
         m_cExcel.ReadColumn(txtReadLookUpColumn.Text, dtColumnCells, CShort(txtReadStartAtRow.Text))
         dtColumnCells.Columns(0).ColumnName = "Path and File Name"
 
+        'if the list holds bare file names then put the chosen folder before each of them.
+        If optUseFolderLoadList.Checked = True Then
+            For Each drFile As DataRow In dtColumnCells.Rows
+                drFile(0) = clsUtil.Path_FixTrailingSeparator(txtUseFolderListTab.Text) & drFile(0).ToString
+            Next
+        End If
+
         'if remove duplicates is selected then remove any duplicate rows from datatable before sending it to the batch.
         If optDuplicatesYes.Checked = False Then
             dtColumnCells = dtColumnCells.DefaultView.ToTable(True, dtColumnCells.Columns(0).ColumnName)
@@ -546,6 +553,27 @@ Partial Public Class Form1
     End Sub
 
 
+    Private Sub Button1_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Button1.Click
+        'changed the way it was to this way.
+        ToolStripStatusLabel1.ForeColor = Color.White
+        ToolStripStatusLabel1.BackColor = Color.Red
+        Cursor = Cursors.WaitCursor
+        ToolStripStatusLabel1.Text = "Please wait!"
+        Application.DoEvents()
+
+        If UserDGV_BatchResults.DataGridView1.RowCount > 0 Then
+            DisableInterface()
+            btnExit.Enabled = True
+            btnExit.Text = "Cancel"
+            m_cDGV_to_XLS.WriteDataGridViewToXLS_COM(Me.UserDGV_BatchResults.DataGridView1)
+            EnableInterface()
+        Else
+            MsgBox("There is nothing to export!")
+        End If
+
+        ResetsInterface()
+    End Sub
+
     Private Sub RecursiveSearch(ByVal sPath As String, ByVal strPattern As String, ByRef m_sAllFileNames As String())
         Dim sDirs As String()
         Dim sFiles As String()
@@ -593,6 +621,13 @@ Partial Public Class Form1
                 System.Diagnostics.Process.Start(UserDGV_SearchFolders.DataGridView1.Rows(e.RowIndex).Cells(0).Value.ToString)
             Catch ex As Exception
             End Try
+        End If
+    End Sub
+
+    Private Sub dgvFileList_CellDoubleClick(ByVal sender As System.Object, ByVal e As System.Windows.Forms.DataGridViewCellEventArgs) Handles UserDGV_DragDrop.DataGridView_CellDoubleClick, UserDGV_SearchFolders.DataGridView_CellDoubleClick
+        ' As the tooltips say, a double click removes that one item from the list.
+        If e.RowIndex >= 0 Then
+            DirectCast(sender, DataGridView).Rows.RemoveAt(e.RowIndex)
         End If
     End Sub
 

@@ -87,9 +87,15 @@ Public Class DataAccessOdbc
     Public Overrides Function ExecuteNonQuery(ByVal sSQL As String, ByVal sPara() As String, ByVal sDbType() As OleDb.OleDbType, ByVal sValues() As String) As Integer
         Dim oCmd As OdbcCommand
         Dim iRec As Integer
+        Dim iCnt As Integer
 
         Try
             oCmd = New OdbcCommand(sSQL, CType(OpenConnection(), OdbcConnection))
+            ' ODBC binds the ? placeholders by position, in the order of sValues. The values go as
+            ' text and the data source converts them to the column types.
+            For iCnt = 0 To UBound(sValues)
+                oCmd.Parameters.AddWithValue(sPara(iCnt), sValues(iCnt))
+            Next iCnt
             iRec = oCmd.ExecuteNonQuery
             Return iRec
         Catch ex As Exception
@@ -98,8 +104,44 @@ Public Class DataAccessOdbc
         End Try
     End Function
 
+    ''' <summary>
+    ''' Runs every statement in one transaction. It returns the total rows affected, or -1 if any
+    ''' statement fails and all are rolled back.
+    ''' </summary>
     Public Overrides Function ExecuteNonQueryTransactions(ByVal sSQL() As String) As Integer
+        Dim cmd As OdbcCommand = New OdbcCommand
+        Dim conn As OdbcConnection
+        Dim trans As OdbcTransaction = Nothing
+        Dim iCnt As Integer
+        Dim iRec As Integer
 
+        Try
+            conn = CType(OpenConnection(), OdbcConnection)
+            Try
+                trans = conn.BeginTransaction()
+                cmd.Connection = conn
+                cmd.Transaction = trans
+                For iCnt = LBound(sSQL) To UBound(sSQL)
+                    cmd.CommandText = sSQL(iCnt)
+                    iRec += cmd.ExecuteNonQuery()
+                Next iCnt
+                trans.Commit()
+            Catch e As Exception
+                ' Errors from Rollback are swallowed so that -1 is still returned.
+                Try
+                    trans.Rollback()
+                Catch
+                End Try
+                Return -1
+            Finally
+                conn.Close()
+            End Try
+        Catch e As Exception
+            ' Reached only when opening the connection fails, so the first statement is reported.
+            clsError.FormatErrorText(e, sSQL(iCnt))
+            Return -1
+        End Try
+        Return iRec
     End Function
 
     Public Overrides Function ExecuteScalar(ByVal sSQL As String) As Long
