@@ -36,10 +36,10 @@ Partial Public Class FormFoundExelFiles
         Else : Me.Tag = ListBox1.Text
         End If
 
-        Hide()
+        Close()
     End Sub
 
     Private Sub btnCancel_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles btnCancel.Click
-        Hide()
+        Close()
     End Sub
 End Class
