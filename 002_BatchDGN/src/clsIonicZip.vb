@@ -79,6 +79,8 @@ Public Class clsIonicZip
     Public Function SaveZip(ByVal sDestinationZipFile As String) As String
         Try
             m_oZip.Save(sDestinationZipFile)
+            ' A saved archive keeps its entries, so the next one starts from a new, empty archive.
+            m_oZip = New Ionic.Zip.ZipFile
             SaveZip = ""
         Catch ex As Exception
             SaveZip = ex.Message

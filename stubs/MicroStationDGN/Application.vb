@@ -142,17 +142,33 @@ Public Class DesignFile
 End Class
 
 Public Class ModelReferences
-    Inherits List(Of ModelReference)
+    Implements IEnumerable
+
+    Private ReadOnly m_oModels As New List(Of ModelReference)
+
+    Friend Sub Add(ByVal oModel As ModelReference)
+        m_oModels.Add(oModel)
+    End Sub
+
+    Public ReadOnly Property Count As Integer
+        Get
+            Return m_oModels.Count
+        End Get
+    End Property
 
     ''' <summary>
     ''' A number counts from 1; any other value is a model name.
     ''' </summary>
-    Public Default Overloads ReadOnly Property Item(ByVal Index As Object) As ModelReference
+    Default Public ReadOnly Property Item(ByVal Index As Object) As ModelReference
         Get
-            If TypeOf Index Is String Then Return Find(Function(oModel) oModel.Name = CStr(Index))
-            Return MyBase.Item(CInt(Index) - 1)
+            If TypeOf Index Is String Then Return m_oModels.Find(Function(oModel) oModel.Name = CStr(Index))
+            Return m_oModels(CInt(Index) - 1)
         End Get
     End Property
+
+    Public Function GetEnumerator() As IEnumerator Implements IEnumerable.GetEnumerator
+        Return m_oModels.GetEnumerator()
+    End Function
 End Class
 
 Public Class ModelReference

@@ -15,19 +15,6 @@ Public Class ExcelTests
         Return Enumerable.Range(1, iLastRow).Select(Function(iRow) CStr(oSheet.Cells(iRow, iColumn).Value)).ToArray()
     End Function
 
-    ''' <summary>
-    ''' Presses a button and answers what it opens; returns the texts of the dialogs it showed.
-    ''' </summary>
-    Friend Shared Function Press(ByVal oButton As Button, ByVal ParamArray oAnswers() As Action(Of Form)) As List(Of String)
-        Using oDialogs As New DialogAnswerer
-            For Each oAnswer As Action(Of Form) In oAnswers
-                oDialogs.Answer(oAnswer)
-            Next
-            oButton.PerformClick()
-            Return oDialogs.Texts
-        End Using
-    End Function
-
     <Test>
     Public Sub ExportToExcel_WritesEachListIntoANewWorkbook()
         Dim oForm As Batch_DGN.Form1 = FilesTab("Drag and Drop")

@@ -39,6 +39,19 @@ Public Module TestProgram
         TestSetup.Raise(oGrid, "OnDragDrop", New DragEventArgs(oData, 0, oPoint.X, oPoint.Y, DragDropEffects.All, DragDropEffects.Copy))
     End Sub
 
+    ''' <summary>
+    ''' Presses a button and answers what it opens; returns the texts of the dialogs it showed.
+    ''' </summary>
+    Public Function Press(ByVal oButton As Button, ByVal ParamArray oAnswers() As Action(Of Form)) As List(Of String)
+        Using oDialogs As New DialogAnswerer
+            For Each oAnswer As Action(Of Form) In oAnswers
+                oDialogs.Answer(oAnswer)
+            Next
+            oButton.PerformClick()
+            Return oDialogs.Texts
+        End Using
+    End Function
+
     Public Function GridValues(ByVal oGrid As DataGridView, Optional ByVal iColumn As Integer = 0) As String()
         Return oGrid.Rows.Cast(Of DataGridViewRow)().Where(Function(oRow) Not oRow.IsNewRow).Select(Function(oRow) CStr(oRow.Cells(iColumn).Value)).ToArray()
     End Function
