@@ -26,7 +26,10 @@ Public Class DialogAnswerer
             If oForm.Modal AndAlso oForm.Visible AndAlso Not oForm.InvokeRequired AndAlso m_oSeen.Add(oForm) Then
                 Texts.Add(TextOf(oForm))
                 If m_oAnswers.Count > 0 Then
-                    m_oAnswers.Dequeue()(oForm)
+                    ' Run after this tick, so that a dialog the answer opens is answered in turn.
+                    Dim oAnswer As Action(Of Form) = m_oAnswers.Dequeue()
+                    Dim oDialog As Form = oForm
+                    oDialog.BeginInvoke(New Action(Sub() oAnswer(oDialog)))
                 Else
                     oForm.DialogResult = DialogResult.OK
                 End If

@@ -1,14 +1,14 @@
 ''' <summary>
 ''' The program's main window as My.MyApplication makes it: the default instance of Form1, shown
-''' with the licence dialog answered Cancel.
+''' with the licence dialog answered Cancel, or as the caller answers it.
 ''' </summary>
 Public Module TestProgram
 
-    Public Function MainForm() As Batch_DGN.Form1
+    Public Function MainForm(Optional ByVal oLicenceAnswer As Action(Of Form) = Nothing) As Batch_DGN.Form1
         Dim oForm As Batch_DGN.Form1 = Batch_DGN.My.MyProject.Forms.Form1
         If Not oForm.Visible Then
             Using oDialogs As New DialogAnswerer
-                oDialogs.Answer(Sub(oLicence) DialogAnswerer.Click(oLicence, "btnCancel"))
+                oDialogs.Answer(If(oLicenceAnswer, Sub(oLicence) DialogAnswerer.Click(oLicence, "btnCancel")))
                 oForm.Show()
             End Using
             ' The splash screen, modal on its own thread, keeps the window disabled until it closes.

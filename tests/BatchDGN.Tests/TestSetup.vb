@@ -18,7 +18,6 @@ Public Class TestSetup
 
     <OneTimeTearDown>
     Public Sub RemoveFolder()
-        Batch_DGN.My.MyProject.Forms.Form1 = Nothing
         Directory.Delete(Folder, True)
     End Sub
 
