@@ -503,11 +503,6 @@ Public Module clsDataSetUtility
         sRightColumn = RightColumn
 
 
-        ' IMPORTANT!
-        ds = New DataSet ' Reset the DataSet
-        dsTemp = tbLeft.Copy.DataSet
-        ds.Tables.Add(tbLeft.Copy)
-        ds.Tables.Add(tbRight.Copy)
 
         Select Case JoinType
             Case "INNER", "LEFT"
@@ -532,7 +527,7 @@ Public Module clsDataSetUtility
                 ResultTable = JoinTables(LeftTable, RightTable, LeftColumn, RightColumn, "LEFT")
 
                 ' Find the records on the LEFT
-                Rows = tempResult.Select(TabColName(LeftTable.TableName, LeftColumn) & " is null")
+                Rows = tempResult.Select(LeftColumn & " is null")
                 For Each dr As DataRow In Rows
                     ResultTable.ImportRow(dr)
                 Next
@@ -542,6 +537,12 @@ Public Module clsDataSetUtility
             Case Else
                 Throw New ApplicationException("SQL syntax error: Unknown Join type '" & JoinType & "'")
         End Select
+
+        ' IMPORTANT!
+        ds = New DataSet ' Reset the DataSet
+        dsTemp = tbLeft.Copy.DataSet
+        ds.Tables.Add(tbLeft.Copy)
+        ds.Tables.Add(tbRight.Copy)
 
         ' Add a relationship
         Try
@@ -558,7 +559,7 @@ Public Module clsDataSetUtility
         RightColumns = GetTableColumns(tbRight.TableName)
 
 
-        For Each TempRowLeft In tbLeft.Rows
+        For Each TempRowLeft In ds.Tables(0).Rows
             ParentRows = TempRowLeft.GetParentRows("__RELATIONSHIP__")
 
             ' Check to see if it's an appropriate JOIN
@@ -586,11 +587,11 @@ Public Module clsDataSetUtility
 
                         If tbRight.TableName = "__RIGHTTABLE__" Then
                             For i = 0 To tbRight.Columns.Count - 1
-                                If IsDBNull(TempRowNew(i)) Then TempRowNew(i) = TempRowRight(i)
+                                If IsDBNull(TempRowNew(tbLeft.Columns.Count + i)) Then TempRowNew(tbLeft.Columns.Count + i) = TempRowRight(i)
                             Next
                         Else
                             For Each RightColumnName In RightColumns
-                                TempRowNew(TabColName(tbRight.TableName, RightColumnName)) = TempRowRight(RightColumnName)
+                                TempRowNew(RightColumnName) = TempRowRight(RightColumnName)
                             Next
                         End If
 
@@ -604,11 +605,11 @@ Public Module clsDataSetUtility
 
                             If tbRight.TableName = "__RIGHTTABLE__" Then
                                 For i = 0 To tbRight.Columns.Count - 1
-                                    If IsDBNull(TempRowNew(i)) Then TempRowNew(i) = TempRowRight(i)
+                                    If IsDBNull(TempRowNew(tbLeft.Columns.Count + i)) Then TempRowNew(tbLeft.Columns.Count + i) = TempRowRight(i)
                                 Next
                             Else
                                 For Each RightColumnName In RightColumns
-                                    TempRowNew(TabColName(tbRight.TableName, RightColumnName)) = TempRowRight(RightColumnName)
+                                    TempRowNew(RightColumnName) = TempRowRight(RightColumnName)
                                 Next
                             End If
 
@@ -619,8 +620,8 @@ Public Module clsDataSetUtility
         Next
 
         ds.Relations.Remove("__RELATIONSHIP__")
-        If LeftTable.TableName = "__LEFTTABLE__" Then ds.Tables.Remove(LeftTable)
-        If RightTable.TableName = "__RIGHTTABLE__" Then ds.Tables.Remove(RightTable)
+        If LeftTable.TableName = "__LEFTTABLE__" Then LeftTable.DataSet.Tables.Remove(LeftTable)
+        If RightTable.TableName = "__RIGHTTABLE__" Then RightTable.DataSet.Tables.Remove(RightTable)
 
         Return ResultTable
     End Function
