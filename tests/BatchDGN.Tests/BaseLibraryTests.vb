@@ -48,11 +48,19 @@ Public Class BaseLibraryTests
     <Test>
     Public Sub FormSettings_SaveAndLoadTheFormAndItsControls()
         Dim oSettings As New clsMainFormSettings
-        Using oForm As Form = SettingsForm(True)
+        Using oForm As Form = SettingsForm()
+            ' As a program does: its settings are loaded at start, then changed and saved.
+            oSettings.LoadFormSettings(oForm)
+            Dim bFirstRun As Boolean = oSettings.FirstRunOnThisPC
             oForm.Size = New Drawing.Size(640, 480)
+            DirectCast(oForm.Controls.Find("tabSettings", True)(0), TabControl).SelectedIndex = 1
+            DirectCast(oForm.Controls.Find("chkSettings", True)(0), CheckBox).Checked = False
+            oForm.Controls.Find("txtSettings", True)(0).Text = "kept text"
+            DirectCast(oForm.Controls.Find("optSecond", True)(0), RadioButton).Checked = True
             oSettings.SaveFormSettings(oForm)
         End Using
-        Using oForm As Form = SettingsForm(False)
+        Using oForm As Form = SettingsForm()
+            oForm.Controls.Add(New CheckBox With {.Name = "chkNeverSaved"})
             oSettings.LoadFormSettings(oForm)
             Assert.That(oForm.Size, [Is].EqualTo(New Drawing.Size(640, 480)))
             Assert.That(DirectCast(oForm.Controls.Find("tabSettings", True)(0), TabControl).SelectedIndex, [Is].EqualTo(1))
@@ -65,23 +73,21 @@ Public Class BaseLibraryTests
     End Sub
 
     ''' <summary>
-    ''' A form named SettingsForm; bChosen gives its controls the values to be saved.
+    ''' A form named SettingsForm with a tab control, a check box, a text box and two radio buttons.
     ''' </summary>
-    Private Shared Function SettingsForm(ByVal bChosen As Boolean) As Form
+    Private Shared Function SettingsForm() As Form
         Dim oForm As New Form With {.Name = "SettingsForm"}
         Dim oTabs As New TabControl With {.Name = "tabSettings"}
         oTabs.TabPages.Add("one")
         oTabs.TabPages.Add("two")
         Dim oGroup As New GroupBox With {.Name = "grpSettings"}
-        oGroup.Controls.Add(New RadioButton With {.Name = "optFirst", .Checked = Not bChosen})
-        oGroup.Controls.Add(New RadioButton With {.Name = "optSecond", .Checked = bChosen})
+        oGroup.Controls.Add(New RadioButton With {.Name = "optFirst"})
+        oGroup.Controls.Add(New RadioButton With {.Name = "optSecond"})
         oTabs.TabPages(0).Controls.Add(oGroup)
-        oTabs.TabPages(1).Controls.Add(New TextBox With {.Name = "txtSettings", .Text = If(bChosen, "kept text", "")})
+        oTabs.TabPages(1).Controls.Add(New TextBox With {.Name = "txtSettings"})
         oForm.Controls.Add(oTabs)
-        oForm.Controls.Add(New CheckBox With {.Name = "chkSettings", .Checked = Not bChosen})
-        If Not bChosen Then oForm.Controls.Add(New CheckBox With {.Name = "chkNeverSaved"})
+        oForm.Controls.Add(New CheckBox With {.Name = "chkSettings"})
         oForm.Show()
-        If bChosen Then oTabs.SelectedIndex = 1
         Return oForm
     End Function
 
