@@ -2,38 +2,8 @@ Imports Base.Business
 Imports Base.Data
 
 ''' <summary>
-''' A caller's business object over the Customer table, with its rules.
-''' </summary>
-Public Class CustomerObject
-    Inherits BusinessObject
-
-    Public Sub New(ByVal sConnectionString As String)
-        MyBase.New(sConnectionString, "DataAccessOdbc")
-        TableName = "Customer"
-        FieldList = "Id, Name, Qty"
-        BusinessRuleObject = New CustomerRule
-    End Sub
-
-    Public Function Load() As DataSet
-        Return GetDataSet()
-    End Function
-End Class
-
-Public Class CustomerRule
-    Inherits BusinessRule
-
-    Public Sub New()
-        RequiredFields.Add("Name, Customer name")
-    End Sub
-
-    Public Overrides Sub CheckRulesHook(ByVal ds As DataSet, ByVal tableName As String)
-        If CInt(ds.Tables(tableName).Rows(0)("Qty")) > 100 Then AddBrokenRule("At most 100 a customer")
-    End Sub
-End Class
-
-''' <summary>
-''' Base's data access through unixODBC and SQLite's ODBC driver, its business rules, and its table
-''' utilities.
+''' Base's data access through unixODBC and SQLite's ODBC driver, its business rules (as the README's
+''' example uses them), and its table utilities.
 ''' </summary>
 <TestFixture>
 Public Class BaseDataTests
@@ -76,7 +46,7 @@ Public Class BaseDataTests
 
     <Test>
     Public Sub BusinessObject_RefusesASaveThatBreaksARule_AndSavesACleanOne()
-        Dim oCustomers As New CustomerObject(m_sConnection)
+        Dim oCustomers As New BaseExample.Customers(m_sConnection)
         oCustomers.ExecuteNonQuery("INSERT INTO Customer (Name, Qty) VALUES ('Ann', 5)")
         Dim ds As DataSet = oCustomers.Load()
         Dim oRow As DataRow = ds.Tables("Customer").Rows(0)
@@ -103,7 +73,7 @@ Public Class BaseDataTests
         dt.Columns.Add("D", GetType(Date))
         dt.Columns.Add("L", GetType(Long))
         dt.Rows.Add("", 0, 0D, Date.MinValue, 0L)
-        Dim oRule As New CustomerRule
+        Dim oRule As New BaseExample.CustomerRule
         oRule.RequiredFields.Clear()
         For Each sField As String In {"S", "I, Number", "M", "D", "L"}
             oRule.RequiredFields.Add(sField)

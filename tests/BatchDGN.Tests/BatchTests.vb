@@ -114,12 +114,6 @@ Public Class BatchTests
         Next
     End Sub
 
-    Private Shared Function ZipEntries(ByVal sZipFile As String) As String()
-        Using oZip As Ionic.Zip.ZipFile = Ionic.Zip.ZipFile.Read(sZipFile)
-            Return oZip.Entries.Select(Function(oEntry) oEntry.FileName).ToArray()
-        End Using
-    End Function
-
     Private Shared Function ZipTab(ByVal sFolder As String, ByVal ParamArray sFiles() As String) As Batch_DGN.Form1
         Dim oForm As Batch_DGN.Form1 = PrintTab(sFiles)
         oForm.TabPrintConvertZip.SelectTab(2)

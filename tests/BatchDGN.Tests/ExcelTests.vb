@@ -73,12 +73,6 @@ Public Class ExcelTests
         Return oForm
     End Function
 
-    Private Shared Function ZipEntries(ByVal sZipFile As String) As String()
-        Using oZip As Ionic.Zip.ZipFile = Ionic.Zip.ZipFile.Read(sZipFile)
-            Return oZip.Entries.Select(Function(oEntry) oEntry.FileName).ToArray()
-        End Using
-    End Function
-
     <Test>
     Public Sub LoadFileList_ReadsTheExportedListIntoTheBatch()
         Dim sFiles() As String = TestSetup.MakeFiles("listed", "a.dgn", "b.dgn")

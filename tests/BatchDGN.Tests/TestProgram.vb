@@ -52,6 +52,12 @@ Public Module TestProgram
         End Using
     End Function
 
+    Public Function ZipEntries(ByVal sZipFile As String) As String()
+        Using oZip As Ionic.Zip.ZipFile = Ionic.Zip.ZipFile.Read(sZipFile)
+            Return oZip.Entries.Select(Function(oEntry) oEntry.FileName).ToArray()
+        End Using
+    End Function
+
     Public Function GridValues(ByVal oGrid As DataGridView, Optional ByVal iColumn As Integer = 0) As String()
         Return oGrid.Rows.Cast(Of DataGridViewRow)().Where(Function(oRow) Not oRow.IsNewRow).Select(Function(oRow) CStr(oRow.Cells(iColumn).Value)).ToArray()
     End Function
