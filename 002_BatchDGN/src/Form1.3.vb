@@ -554,7 +554,7 @@ Partial Public Class Form1
 
 
     Private Sub Button1_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Button1.Click
-        'changed the way it was to this way.
+        ' The Batch Results list is exported as its twins on the file selection tabs are.
         ToolStripStatusLabel1.ForeColor = Color.White
         ToolStripStatusLabel1.BackColor = Color.Red
         Cursor = Cursors.WaitCursor
