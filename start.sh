@@ -12,5 +12,5 @@ fi
 bash stubs/plotter.sh
 pkill -x ustation || true
 stubs/ustation/bin/Debug/net48/ustation $DESIGN_FILE &
-MONO_IOMAP=all mono 002_BatchDGN/src/bin/Debug/net48/BatchDGN.exe
+MONO_IOMAP=all MONO_WINFORMS_XIM_STYLE=disabled mono 002_BatchDGN/src/bin/Debug/net48/BatchDGN.exe
 kill %1

@@ -12,9 +12,9 @@ for NUMBER in $(seq 90 199); do [ -e /tmp/.X$NUMBER-lock ] || break; done
 Xvfb :$NUMBER -screen 0 1280x1024x24 -nolisten tcp > /dev/null 2>&1 &
 XVFB=$!
 trap 'kill $XVFB' EXIT
-export DISPLAY=:$NUMBER HOME="$(mktemp -d)" MONO_IOMAP=all
+export DISPLAY=:$NUMBER HOME="$(mktemp -d)" MONO_IOMAP=all MONO_WINFORMS_XIM_STYLE=disabled
 for i in $(seq 100); do xdotool getdisplaygeometry > /dev/null 2>&1 && break; sleep 0.1; done
-mono "$RUNNER" "$TESTS" --inprocess --noresult --work="$HOME" 2>&1 | tee "$HOME/tests.log"
+mono "$RUNNER" "$TESTS" --inprocess --labels=Before --noresult --work="$HOME" 2>&1 | tee "$HOME/tests.log"
 PASSED=$(sed -n 's/.*Test Count: [0-9]*, Passed: \([0-9]*\), Failed: \([0-9]*\).*/\1/p' "$HOME/tests.log")
 FAILED=$(sed -n 's/.*Test Count: [0-9]*, Passed: \([0-9]*\), Failed: \([0-9]*\).*/\2/p' "$HOME/tests.log")
 echo "${PASSED:-0} passed, ${FAILED:-1} failed"

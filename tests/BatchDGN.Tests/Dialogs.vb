@@ -3,7 +3,8 @@ Imports System.Reflection
 ''' <summary>
 ''' Answers the modal dialogs and message boxes that a test's own calls open: a timer on the test's
 ''' thread finds each new modal form of that thread, notes its text and answers it with the next
-''' queued answer, or else with OK.
+''' queued answer, or else with OK. The splash screen, modal on its own thread, is left to close
+''' itself (Mono's InvokeRequired can miss its thread).
 ''' </summary>
 Public Class DialogAnswerer
     Implements IDisposable
@@ -23,7 +24,7 @@ Public Class DialogAnswerer
 
     Private Sub m_oTimer_Tick(ByVal sender As Object, ByVal e As EventArgs) Handles m_oTimer.Tick
         For Each oForm As Form In Application.OpenForms.Cast(Of Form)().ToList()
-            If oForm.Modal AndAlso oForm.Visible AndAlso Not oForm.InvokeRequired AndAlso m_oSeen.Add(oForm) Then
+            If oForm.Modal AndAlso oForm.Visible AndAlso Not oForm.InvokeRequired AndAlso Not TypeOf oForm Is Batch_DGN.frmSplashScreen AndAlso m_oSeen.Add(oForm) Then
                 Texts.Add(TextOf(oForm))
                 If m_oAnswers.Count > 0 Then
                     ' Run after this tick, so that a dialog the answer opens is answered in turn.
