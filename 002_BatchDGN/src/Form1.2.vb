@@ -125,6 +125,7 @@ Partial Public Class Form1
 
             Dim oDataGridViewCellStyle As New DataGridViewCellStyle()
             oDataGridViewCellStyle.SelectionBackColor = Color.SkyBlue
+            oDataGridViewCellStyle.Font = UserDGV_DragDrop.DataGridView1.Font
 
             Dim dgvLinkColumn As New DataGridViewLinkColumn
             ' DataPropertyName must match the bound column name exactly. With AutoGenerateColumns

@@ -11,6 +11,8 @@ Public Class FileListTests
         Dim oForm As Batch_DGN.Form1 = FilesTab("Drag and Drop")
         Dim sFiles() As String = TestSetup.MakeFiles("drop", "a.dgn", "b.dgn")
         DropFiles(oForm.UserDGV_DragDrop.DataGridView1, sFiles)
+        ' The list draws its rows (under Mono a list whose paint throws is hidden behind a red cross).
+        oForm.UserDGV_DragDrop.DataGridView1.DrawToBitmap(New Drawing.Bitmap(900, 300), New Drawing.Rectangle(0, 0, 900, 300))
         Assert.That(GridValues(oForm.UserDGV_DragDrop.DataGridView1), [Is].EqualTo(sFiles))
         Assert.That(oForm.UserDGV_DragDrop.Label1.Text, [Is].EqualTo("Total: 2, Selected: 0"))
     End Sub
@@ -70,6 +72,7 @@ Public Class FileListTests
             Else
                 Assert.That(sFound, [Is].EquivalentTo({sFiles(0)}))
             End If
+            oGrid.DrawToBitmap(New Drawing.Bitmap(900, 300), New Drawing.Rectangle(0, 0, 900, 300))
         Next
         Assert.That(oForm.btnExit.Text, [Is].EqualTo("Exit"))
     End Sub
