@@ -495,6 +495,9 @@ Public Module clsDataSetUtility
         ' This must run while ds still holds the first DataSet built above. BuildTempTable looks
         ' up each table name there to copy column types, and ds is replaced right after.
         ResultTable = BuildTempTable()
+        ' Only the tables this call added are taken out again; a FULL join does not reach the end.
+        If LeftTable.DataSet Is o.DataSet Then o.DataSet.Tables.Remove(LeftTable)
+        If RightTable.DataSet Is p.DataSet Then p.DataSet.Tables.Remove(RightTable)
 
         'Swap it if it's a RIGHT
         tbLeft = LeftTable
@@ -620,8 +623,6 @@ Public Module clsDataSetUtility
         Next
 
         ds.Relations.Remove("__RELATIONSHIP__")
-        If LeftTable.TableName = "__LEFTTABLE__" Then LeftTable.DataSet.Tables.Remove(LeftTable)
-        If RightTable.TableName = "__RIGHTTABLE__" Then RightTable.DataSet.Tables.Remove(RightTable)
 
         Return ResultTable
     End Function

@@ -120,8 +120,12 @@ Public Class BaseDataTests
                     dtOrders.TableName = ""
                     dtCustomers.TableName = ""
                 End If
-                Dim dtJoined As DataTable = Base.clsDataSetUtility.JoinTables(dtOrders, dtCustomers, "CustRef", "CustId", oJoin.Key)
-                Assert.That(Rows(dtJoined), [Is].EqualTo(oJoin.Value), oJoin.Key & " " & sName)
+                ' Joined twice: the first join names unnamed tables, the second finds them named.
+                For iJoin As Integer = 1 To 2
+                    Dim dtJoined As DataTable = Base.clsDataSetUtility.JoinTables(dtOrders, dtCustomers, "CustRef", "CustId", oJoin.Key)
+                    Assert.That(Rows(dtJoined), [Is].EqualTo(oJoin.Value), oJoin.Key & " " & sName & " " & iJoin)
+                    Assert.That(dtOrders.DataSet Is Nothing AndAlso dtCustomers.DataSet Is Nothing, [Is].True, "left in a DataSet")
+                Next
             Next
         Next
         Assert.Throws(Of ApplicationException)(Sub() Base.clsDataSetUtility.JoinTables(New DataTable("A"), New DataTable("B"), "X", "Y", "CROSS"))
