@@ -58,6 +58,10 @@ Public Class ProgramTests
 
     <Test>
     Public Sub Program_LogsAnUnhandledErrorAndGoesOn_AndExitLogsTheEnd()
+        ' The tests' own main window goes first: a click on the screen meant for the program could land
+        ' on it, and would be handled when a later test lets messages through.
+        Batch_DGN.My.MyProject.Forms.Form1 = Nothing
+        Application.DoEvents()
         Dim sProgram As String = Path.Combine(TestContext.CurrentContext.TestDirectory, "BatchDGN.exe")
         Using oProgram As Process = Process.Start(New ProcessStartInfo("mono", """" & sProgram & """") With {.UseShellExecute = False})
             Try
