@@ -217,7 +217,7 @@ Public Module clsDataSetUtility
 
         Try
             For Each dc As DataColumn In dv.Table.Columns
-                sLine = sLine & ","
+                sLine = sLine & "," & dc.ColumnName
             Next
             sLine = Mid(sLine, 2)
             Debug.Print(sLine)
@@ -264,11 +264,11 @@ Public Module clsDataSetUtility
     Public Sub TrimForDB4(ByRef dt As DataTable)
         Try
             For Each dc As DataColumn In dt.Columns
-                If dc.DataType Is System.Type.GetType("System.String") Then
+                If dc.DataType Is System.Type.GetType("System.String") AndAlso Not dc.ReadOnly Then
                     For Each dr As DataRow In dt.Rows
-                        ' DBNull.ToString is empty, so null values become "". Exceptions are
-                        ' swallowed, and rows already trimmed stay trimmed.
-                        dr(dc) = dr(dc).ToString.Trim
+                        ' DBNull.ToString is empty, so null values become "". Deleted rows and
+                        ' read-only columns are left as they are.
+                        If dr.RowState <> DataRowState.Deleted Then dr(dc) = dr(dc).ToString.Trim
                     Next
                 End If
             Next
@@ -406,12 +406,12 @@ Public Module clsDataSetUtility
         Dim sValue2 As String = Value2
         Dim sValue3 As String = Value3
         For Each dr In Grid.Rows
-            ' And evaluates all three tests for every row. Trim turns a Nothing cell into "",
+            ' And evaluates all three tests for every row. A Nothing or DBNull cell reads as "",
             ' which equals a Nothing or empty search value. The index is the grid's own,
             ' placeholder row included.
-            If Trim(dr.Cells(ColumnName1).Value) = sValue1 And _
-               Trim(dr.Cells(ColumnName2).Value) = sValue2 And _
-               Trim(dr.Cells(ColumnName3).Value) = sValue3 Then
+            If Trim(dr.Cells(ColumnName1).Value & "") = sValue1 And _
+               Trim(dr.Cells(ColumnName2).Value & "") = sValue2 And _
+               Trim(dr.Cells(ColumnName3).Value & "") = sValue3 Then
                 Return (dr.Index)
             End If
         Next
@@ -422,7 +422,7 @@ Public Module clsDataSetUtility
         Dim dr As DataGridViewRow
         Dim sValue As String = Value
         For Each dr In Grid.Rows
-            If Trim(dr.Cells(ColumnName).Value) = sValue Then
+            If Trim(dr.Cells(ColumnName).Value & "") = sValue Then
                 Return (dr.Index)
             End If
         Next
@@ -530,7 +530,7 @@ Public Module clsDataSetUtility
                 ResultTable = JoinTables(LeftTable, RightTable, LeftColumn, RightColumn, "LEFT")
 
                 ' Find the records on the LEFT
-                Rows = tempResult.Select(LeftColumn & " is null")
+                Rows = tempResult.Select(TabColName(LeftTable.TableName, LeftColumn) & " is null")
                 For Each dr As DataRow In Rows
                     ResultTable.ImportRow(dr)
                 Next
@@ -555,6 +555,7 @@ Public Module clsDataSetUtility
             ds.Relations.Add(New DataRelation("__RELATIONSHIP__", ds.Tables(1).Columns(sRightColumn), ds.Tables(0).Columns(sLeftColumn), False))
         Catch ex As Exception
             FormatErrorText(ex, "")
+            Throw
         End Try
 
         r = ResultTable.NewRow
@@ -575,7 +576,7 @@ Public Module clsDataSetUtility
                     TempRowNew.ItemArray = TempRowLeft.ItemArray
                 Else
                     For Each LeftColumnName In LeftColumns
-                        TempRowNew(LeftColumnName) = TempRowLeft(LeftColumnName)
+                        TempRowNew(TabColName(tbLeft.TableName, LeftColumnName)) = TempRowLeft(LeftColumnName)
                     Next
                 End If
 
@@ -594,7 +595,7 @@ Public Module clsDataSetUtility
                             Next
                         Else
                             For Each RightColumnName In RightColumns
-                                TempRowNew(RightColumnName) = TempRowRight(RightColumnName)
+                                TempRowNew(TabColName(tbRight.TableName, RightColumnName)) = TempRowRight(RightColumnName)
                             Next
                         End If
 
@@ -612,7 +613,7 @@ Public Module clsDataSetUtility
                                 Next
                             Else
                                 For Each RightColumnName In RightColumns
-                                    TempRowNew(RightColumnName) = TempRowRight(RightColumnName)
+                                    TempRowNew(TabColName(tbRight.TableName, RightColumnName)) = TempRowRight(RightColumnName)
                                 Next
                             End If
 
@@ -647,7 +648,8 @@ Public Module clsDataSetUtility
                 NewColumn.DataType = GetType(Integer)
             Else
                 OldColumn = ds.Tables(ColName).Columns(ColPath)
-                NewColumn = New DataColumn(ColPath)
+                ' Named after table and column, so a column name both tables have is not taken twice.
+                NewColumn = New DataColumn(TabColName(ColName, ColPath))
                 NewColumn.DataType = OldColumn.DataType
                 NewColumn.MaxLength = OldColumn.MaxLength
             End If

@@ -151,13 +151,15 @@ Public Class clsDataTable_To_XLS
                     Next
                     sExcelInsertValues = Mid(sExcelInsertValues, 1, Len(sExcelInsertValues) - 1)
 
-                    Dim InsertString As String = "INSERT INTO [TABLE_NAME$] (COLUMNS) VALUES (" & sExcelInsertValues & ")"
+                    ' The values are added after the placeholders are replaced, so a value holding a
+                    ' placeholder word stays as it is.
+                    Dim InsertString As String = "INSERT INTO [TABLE_NAME$] (COLUMNS) VALUES ("
 
                     InsertString = Replace(InsertString, "TABLE_NAME", sOdbcSheetId)
 
                     InsertString = Replace(InsertString, "COLUMNS", sInsertCoulmns)
 
-                    oCommand.CommandText = InsertString
+                    oCommand.CommandText = InsertString & sExcelInsertValues & ")"
                     oCommand.Connection = oConnection
                     oCommand.ExecuteNonQuery()
 

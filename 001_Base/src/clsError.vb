@@ -111,9 +111,10 @@ Public Class clsError
         UrlString = ""
         For i = 1 To Len(txt)
             ch = Mid(txt, i, 1)
-            ' Control characters, non-ASCII characters and "&" are percent-encoded so the body
-            ' cannot start another mailto field. A carriage return (13) becomes "%0D".
-            If ch < Chr(32) Or ch > Chr(126) Or ch = "&" Then 'special chars
+            ' Control characters, non-ASCII characters, "&", "%" and "#" are percent-encoded so the
+            ' body cannot start another mailto field or end the link. A carriage return (13)
+            ' becomes "%0D".
+            If ch < Chr(32) Or ch > Chr(126) Or ch = "&" Or ch = "%" Or ch = "#" Then 'special chars
                 ch = Right("00" & Hex(Asc(ch)), 2) 'replace with their hex values
                 UrlString = UrlString & "%" & ch
             Else

@@ -280,7 +280,8 @@ Public Class clsExcel
 	End Function
 	Public Function OpenWorkbook(ByVal sFileName As String, Optional ByVal bUpdateLinks As Boolean = False, Optional ByVal bReadOnly As Boolean = False, Optional ByVal sFormat As String = "", Optional ByVal sPassword As String = "", Optional ByVal sWriteResPassword As String = "", Optional ByVal bIgnoreReadOnlyRecommended As Boolean = True) As Boolean
 		Try
-			Me.m_oMyWorkBook = CType(m_oExcelApp.Workbooks.Open(sFileName), Object)
+			' An empty format is left out, so Excel uses its own.
+			Me.m_oMyWorkBook = CType(m_oExcelApp.Workbooks.Open(sFileName, UpdateLinks:=bUpdateLinks, ReadOnly:=bReadOnly, Format:=IIf(sFormat = "", System.Type.Missing, sFormat), Password:=sPassword, WriteResPassword:=sWriteResPassword, IgnoreReadOnlyRecommended:=bIgnoreReadOnlyRecommended), Object)
 			If m_oMyWorkBook Is Nothing Then
 				Return (False)
 			Else
@@ -438,6 +439,7 @@ Public Class clsExcel
 					sValuesRead(iRow) = ""
 				End If
 			Next
+			ReadColumn = True
 		End If
 	End Function
 
@@ -479,6 +481,7 @@ Public Class clsExcel
 					oRowReaded(0) = ""
 				End If
 			Next
+			ReadColumn = True
 		End If
 	End Function
 
@@ -518,6 +521,7 @@ Public Class clsExcel
 					sValuesRead(iColumn) = ""
 				End If
 			Next
+			ReadRow = True
 		End If
 	End Function
 
@@ -564,6 +568,7 @@ Public Class clsExcel
 				End Try
 
 			Next
+			ReadRow = True
 		End If
 	End Function
 
@@ -675,8 +680,10 @@ Public Class clsExcel
 			oConnection.Open()
 		Catch ex As System.Data.OleDb.OleDbException
 			Console.WriteLine(ex.Message)
+			Return m_dsData
 		Catch ex As System.Exception
 			Console.WriteLine(ex.Message)
+			Return m_dsData
 		End Try
 
 		If sSheetName = "" Then
@@ -775,9 +782,9 @@ Public Class clsExcel
 
 				objSheet = objApp.ActiveWorkbook.ActiveSheet
 				sRange = "A1"
-				sLastColumn = "E"
-				' Only columns A to E are written, whatever the table width. The header adds one
-				' row, so 10 data rows give A1:E11.
+				sLastColumn = ColumnLetter(dsData.Tables(0).Columns.Count)
+				' Every column of the table is written. The header adds one row, so 10 data rows of
+				' five columns give A1:E11.
 				eRange = sLastColumn & (dsData.Tables(0).Rows.Count + 1).ToString
 
 				objRange = objSheet.Range(sRange, eRange)
@@ -902,8 +909,8 @@ Public Class clsExcel
 		CloseAllExcelSessions = 0
 		For Each objProcess In objProcessList
 			Try
-				objProcess.Close()
 				objProcess.Kill()
+				objProcess.Close()
 				CloseAllExcelSessions += 1
 			Catch oCloserException As Exception
 			End Try
@@ -971,8 +978,8 @@ Public Class clsExcel
 			m_oExcelApp.visible = False
 			Dim iLastRow As Integer
 
-			GetSheet(iSheetNumber)
-			iLastRow = GetLastRow(m_oMySheet.Name)
+			' A sheet number past the last sheet reads no rows.
+			If GetSheet(iSheetNumber) Then iLastRow = GetLastRow(m_oMySheet.Name)
 			For iRowToRead = 1 To iLastRow
 				' Each call appends one DataTable row, reading from column A to the last used
 				' column. Blank cells become "".
@@ -1045,6 +1052,7 @@ Public Class clsExcel
 				End With
 			End If
 		Catch oAutoFitException As Exception
+			clsError.FormatErrorText(oAutoFitException, "")
 		End Try
 
 	End Sub
@@ -1068,6 +1076,7 @@ Public Class clsExcel
 		Do While m_oMySheet.Columns(ColNo + 1).Left - m_oMySheet.Columns(ColNo).Left + 0.1 < ColWidthPoints
 			m_oMySheet.Columns(ColNo).ColumnWidth = m_oMySheet.Columns(ColNo).ColumnWidth + 0.1
 		Loop
+		m_oExcelApp.ScreenUpdating = True
 
 	End Sub
 

@@ -8,6 +8,7 @@ Public Class clsFileInfoEx
         End Try
     End Sub
     Public Overrides Function ToString() As String
+        If FileInfo Is Nothing Then Return ""
         Return FileInfo.Name
     End Function
 End Class

@@ -49,7 +49,7 @@ Imports System.IO
                     sw.Write("OS Name: " & My.Computer.Info.OSFullName & _
                              ". OS Version: " & My.Computer.Info.OSVersion & _
                              ". " & System.Environment.OSVersion.ServicePack & _
-                             ". OS Platform: " & System.Environment.OSVersion.Platform.ToString & "-bit" & vbCrLf)
+                             ". OS Platform: " & IIf(System.Environment.Is64BitOperatingSystem, "64", "32") & "-bit" & vbCrLf)
                     sw.Write("Physical Memory: " & FormatBytes(CLng(My.Computer.Info.AvailablePhysicalMemory)) & " / " & FormatBytes(CLng(My.Computer.Info.TotalPhysicalMemory)) & _
                                                                        " (Free / Total). Virtual Memory:    " & FormatBytes(CLng(My.Computer.Info.AvailableVirtualMemory)) & " / " & FormatBytes(CLng(My.Computer.Info.TotalVirtualMemory)) & _
                                                                        " (Free / Total)" & vbCrLf)

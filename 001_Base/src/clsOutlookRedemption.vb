@@ -49,7 +49,7 @@ Public Class clsOutlookRedemption
             asAttachments_Valid = sAttachmentsPathAndFileNames.Split(";"c)
             For Each sAttachment In asAttachments_Valid
                 If sAttachment.Trim <> "" Then
-                    oSafeMail.Attachments.ADD(sAttachment)
+                    oSafeMail.Attachments.ADD(sAttachment.Trim)
                 End If
             Next
             ' Addresses are resolved against the address book before sending.
@@ -62,10 +62,14 @@ Public Class clsOutlookRedemption
         Catch ex As System.Exception
             Return ex
         Finally
-            ' This runs after both success and failure, so MAPI is cleaned up every time.
-            oHelper = CreateObject("Redemption.MAPIUtils")
-            'Cleanup MAPI
-            oHelper.CleanUp
+            ' This runs after both success and failure, so MAPI is cleaned up every time. Without
+            ' Redemption there is nothing to clean up, and the answer above stands.
+            Try
+                oHelper = CreateObject("Redemption.MAPIUtils")
+                'Cleanup MAPI
+                oHelper.CleanUp
+            Catch
+            End Try
 
             oSafeMail = Nothing
             oOA = Nothing

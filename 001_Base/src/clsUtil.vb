@@ -353,7 +353,7 @@ Public Class clsUtil
     ''' </summary>
     Public Function BitSet(ByVal Number As Long, ByVal Bit As Long) As Long
         If Bit = 31 Then
-            Number = &H80000000 Or Number
+            Number = &H80000000L Or Number
         Else
             Number = (2 ^ Bit) Or Number
         End If
@@ -363,7 +363,7 @@ Public Class clsUtil
     Public Function BitIsSet(ByVal Number As Long, ByVal Bit As Long) As Boolean
         BitIsSet = False
         If Bit = 31 Then
-            If (Number And &H80000000) <> 0 Then BitIsSet = True
+            If (Number And &H80000000L) <> 0 Then BitIsSet = True
         Else
             If (Number And (2 ^ Bit)) <> 0 Then BitIsSet = True
         End If

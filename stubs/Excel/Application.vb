@@ -103,9 +103,11 @@ Public Class Workbooks
     End Function
 
     ''' <summary>
-    ''' Reads a workbook that SaveAs wrote; a workbook that is open already is returned as it is.
+    ''' Reads a workbook that SaveAs wrote, read-only when asked; a workbook that is open already is
+    ''' returned as it is. Links, formats and passwords play no part here.
     ''' </summary>
-    Public Function Open(ByVal Filename As String, Optional ByVal UpdateLinks As Object = Nothing, Optional ByVal [ReadOnly] As Object = Nothing) As Workbook
+    Public Function Open(ByVal Filename As String, Optional ByVal UpdateLinks As Object = Nothing, Optional ByVal [ReadOnly] As Object = Nothing, Optional ByVal Format As Object = Nothing,
+                         Optional ByVal Password As Object = Nothing, Optional ByVal WriteResPassword As Object = Nothing, Optional ByVal IgnoreReadOnlyRecommended As Object = Nothing) As Workbook
         Dim sFullName As String = Path.GetFullPath(Filename)
         Dim oBook As Workbook
         SyncLock m_oList
@@ -114,6 +116,7 @@ Public Class Workbooks
                 If Not File.Exists(sFullName) Then Throw New COMException("'" & Filename & "' could not be found.")
                 oBook = New Workbook(Path.GetFileName(sFullName), Path.GetDirectoryName(sFullName))
                 oBook.Load(sFullName)
+                oBook.ReadOnly = TypeOf [ReadOnly] Is Boolean AndAlso CBool([ReadOnly])
                 m_oList.Add(oBook)
             End If
         End SyncLock
@@ -151,6 +154,7 @@ Public Class Workbook
 
     Public Property Name As String
     Public Property Path As String
+    Public Property [ReadOnly] As Boolean
     Public ReadOnly Property Sheets As Sheets
 
     Public Sub New(ByVal sName As String, ByVal sPath As String)

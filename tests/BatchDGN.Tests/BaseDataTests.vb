@@ -1,3 +1,4 @@
+Imports System.Runtime.InteropServices
 Imports Base.Business
 Imports Base.Data
 
@@ -17,6 +18,19 @@ Public Class BaseDataTests
         oData.ExecuteNonQuery("CREATE TABLE Customer (Id INTEGER PRIMARY KEY, Name TEXT, Qty INTEGER)")
     End Sub
 
+    <DllImport("libc")>
+    Private Shared Function readlink(ByVal sPath As String, ByVal bBuffer() As Byte, ByVal iSize As Integer) As Integer
+    End Function
+
+    ''' <summary>
+    ''' How many files this process holds open on the database: an open connection holds one.
+    ''' </summary>
+    Private Function OpenOnTheDatabase() As Integer
+        Dim sDatabase As String = m_sConnection.Substring(m_sConnection.IndexOf("Database=") + 9)
+        Dim bTarget(4095) As Byte
+        Return Directory.GetFiles("/proc/self/fd").Count(Function(sFd) Text.Encoding.UTF8.GetString(bTarget, 0, Math.Max(0, readlink(sFd, bTarget, bTarget.Length))) = sDatabase)
+    End Function
+
     <Test>
     Public Sub Odbc_RunsStatements_ReadsAndSavesADataSet()
         Dim oData As New DataAccessOdbc(m_sConnection)
@@ -34,6 +48,8 @@ Public Class BaseDataTests
         ' A failing statement gives 0 rows and is written to the log.
         Assert.That(oData.ExecuteNonQuery("INSERT INTO NoTable VALUES (1)"), [Is].EqualTo(0))
         Assert.That(File.ReadAllText(Base.clsLogToFile.Get_LogPathAndFileName()), Does.Contain("INSERT INTO NoTable VALUES (1)"))
+        ' Each call closes the connection it opened.
+        Assert.That(OpenOnTheDatabase(), [Is].EqualTo(0))
     End Sub
 
     <Test>
@@ -61,10 +77,16 @@ Public Class BaseDataTests
         Assert.That(oCustomers.SaveDataSet(ds), [Is].EqualTo(1))
         Assert.That(oCustomers.BusinessRuleObject.BrokenRuleCount, [Is].EqualTo(0))
         Assert.That(oCustomers.ExecuteScalar("SELECT Qty FROM Customer WHERE Name = 'Anne'"), [Is].EqualTo(6))
+
+        ' With no table name the rules check the first table.
+        oCustomers.TableName = Nothing
+        oRow("Qty") = 500
+        Assert.That(oCustomers.SaveDataSet(ds), [Is].EqualTo(-1))
+        Assert.That(oCustomers.BusinessRuleObject.BrokenRules.Cast(Of String), [Is].EqualTo({"At most 100 a customer"}))
     End Sub
 
     <Test>
-    Public Sub RequiredFields_EmptyMeansBlankTextOrZero_AndOtherTypesCountAsFilled()
+    Public Sub RequiredFields_EmptyMeansBlankTextZeroOrNull_AndOtherTypesCountAsFilled()
         Dim ds As New DataSet
         Dim dt As DataTable = ds.Tables.Add("T")
         dt.Columns.Add("S", GetType(String))
@@ -72,23 +94,25 @@ Public Class BaseDataTests
         dt.Columns.Add("M", GetType(Decimal))
         dt.Columns.Add("D", GetType(Date))
         dt.Columns.Add("L", GetType(Long))
-        dt.Rows.Add("", 0, 0D, Date.MinValue, 0L)
+        dt.Columns.Add("N", GetType(String))
+        dt.Rows.Add("", 0, 0D, Date.MinValue, 0L, DBNull.Value)
         Dim oRule As New BaseExample.CustomerRule
         oRule.RequiredFields.Clear()
-        For Each sField As String In {"S", "I, Number", "M", "D", "L"}
+        For Each sField As String In {"S", "I, Number", "M", "D", "L", "N"}
             oRule.RequiredFields.Add(sField)
         Next
         Assert.That(oRule.CheckRequiredFields(ds, "T"), [Is].False)
-        Assert.That(oRule.BrokenRules.Cast(Of String), [Is].EqualTo({"S is a required field", "Number is a required field", "M is a required field"}))
+        Assert.That(oRule.BrokenRules.Cast(Of String), [Is].EqualTo({"S is a required field", "Number is a required field", "M is a required field", "N is a required field"}))
     End Sub
 
     ''' <summary>
-    ''' Orders 1 and 2 have a customer, order 3 has none, and customer 30 has no order.
+    ''' Orders 1 and 2 have a customer, order 3 has none, and customer 30 has no order. The orders'
+    ''' customer column is named sKey.
     ''' </summary>
-    Private Shared Sub OrdersAndCustomers(ByRef dtOrders As DataTable, ByRef dtCustomers As DataTable)
+    Private Shared Sub OrdersAndCustomers(ByRef dtOrders As DataTable, ByRef dtCustomers As DataTable, ByVal sKey As String)
         dtOrders = New DataTable("Orders")
         dtOrders.Columns.Add("OrderId", GetType(Integer))
-        dtOrders.Columns.Add("CustRef", GetType(Integer))
+        dtOrders.Columns.Add(sKey, GetType(Integer))
         dtOrders.Rows.Add(1, 10)
         dtOrders.Rows.Add(2, 20)
         dtOrders.Rows.Add(3, 99)
@@ -111,20 +135,25 @@ Public Class BaseDataTests
             {"LEFT", {"1,10,10,Ann", "2,20,20,Bob", "3,99,-,-"}},
             {"RIGHT", {"1,10,10,Ann", "2,20,20,Bob", "-,-,30,Cy"}},
             {"FULL", {"1,10,10,Ann", "2,20,20,Bob", "3,99,-,-", "-,-,30,Cy"}}}
+        ' The key columns have names of their own, or the same name in both tables.
         For Each oJoin In oExpected
             For Each sName As String In {"named", ""}
-                Dim dtOrders As DataTable = Nothing
-                Dim dtCustomers As DataTable = Nothing
-                OrdersAndCustomers(dtOrders, dtCustomers)
-                If sName = "" Then
-                    dtOrders.TableName = ""
-                    dtCustomers.TableName = ""
-                End If
-                ' Joined twice: the first join names unnamed tables, the second finds them named.
-                For iJoin As Integer = 1 To 2
-                    Dim dtJoined As DataTable = Base.clsDataSetUtility.JoinTables(dtOrders, dtCustomers, "CustRef", "CustId", oJoin.Key)
-                    Assert.That(Rows(dtJoined), [Is].EqualTo(oJoin.Value), oJoin.Key & " " & sName & " " & iJoin)
-                    Assert.That(dtOrders.DataSet Is Nothing AndAlso dtCustomers.DataSet Is Nothing, [Is].True, "left in a DataSet")
+                For Each sKey As String In {"CustRef", "CustId"}
+                    Dim dtOrders As DataTable = Nothing
+                    Dim dtCustomers As DataTable = Nothing
+                    OrdersAndCustomers(dtOrders, dtCustomers, sKey)
+                    If sName = "" Then
+                        dtOrders.TableName = ""
+                        dtCustomers.TableName = ""
+                    End If
+                    ' Joined twice: the first join names unnamed tables, the second finds them named.
+                    For iJoin As Integer = 1 To 2
+                        Dim dtJoined As DataTable = Base.clsDataSetUtility.JoinTables(dtOrders, dtCustomers, sKey, "CustId", oJoin.Key)
+                        Assert.That(Rows(dtJoined), [Is].EqualTo(oJoin.Value), oJoin.Key & " " & sName & " " & sKey & " " & iJoin)
+                        Assert.That(dtOrders.DataSet Is Nothing AndAlso dtCustomers.DataSet Is Nothing, [Is].True, "left in a DataSet")
+                        ' Each column is named after its table and its own name.
+                        If sName <> "" Then Assert.That(Base.clsDataSetUtility.ColumnsToArray(dtJoined), [Is].EqualTo({"Orders_OrderId", "Orders_" & sKey, "Customers_CustId", "Customers_Name"}))
+                    Next
                 Next
             Next
         Next
@@ -164,6 +193,17 @@ Public Class BaseDataTests
         Assert.That(Rows(dt).Last(), [Is].EqualTo("cy"))
         Assert.That(Rows(Base.clsDataSetUtility.DataRowToDataTable(dt.Select("Name LIKE 'a*'"))).Length, [Is].EqualTo(2))
         Assert.That(Base.clsDataSetUtility.DataRowToDataTable(New DataRow() {}), [Is].Null)
+
+        ' A grid bound to a table goes past a row whose cell is null.
+        Using oGrid As New DataGridView With {.BindingContext = New BindingContext}
+            Dim dtBound As New DataTable
+            dtBound.Columns.Add("Name", GetType(String))
+            dtBound.Rows.Add(DBNull.Value)
+            dtBound.Rows.Add("bob")
+            oGrid.DataSource = dtBound
+            Assert.That(Base.clsDataSetUtility.FindGridRowByCellValue(oGrid, "Name", "bob"), [Is].EqualTo(1))
+            Assert.That(Base.clsDataSetUtility.FindGridRowByCellValue(oGrid, "Name", "Name", "Name", "bob", "bob", "bob"), [Is].EqualTo(1))
+        End Using
     End Sub
 
     <Test>

@@ -23,6 +23,10 @@ Public Class BaseLibraryTests
         Assert.That(clsUtil.GetValue(Of Integer)(DBNull.Value), [Is].EqualTo(0))
         Assert.That(clsUtil.Max(3, 9, 2) - clsUtil.Min(3, 9, 2), [Is].EqualTo(7))
         Assert.That(clsUtil.BitIsSet(8, 3) AndAlso Not clsUtil.BitIsSet(8, 2), [Is].True)
+        ' Bit 31 of a Long is that bit alone.
+        Dim oUtil As New clsUtil
+        Assert.That(oUtil.BitSet(0, 31), [Is].EqualTo(&H80000000L))
+        Assert.That(oUtil.BitIsSet(&H100000000L, 31), [Is].False)
         Assert.That(clsUtil.DistinctStringInArray({"a", "b", "a"}), [Is].EqualTo({"a", "b"}))
         Assert.That(clsUtil.RemoveEmptyStringInArray({"a", " ", "", "b"}), [Is].EqualTo({"a", "b"}))
         Dim bMarks() As Boolean = Nothing
@@ -43,6 +47,7 @@ Public Class BaseLibraryTests
         Assert.That(clsUtil.IsProcessRunning("no such process"), [Is].EqualTo(0))
         Assert.That(New clsFileInfoEx(sFiles(0)).ToString, [Is].EqualTo("report.pdf"))
         Assert.That(New clsFileInfoEx(vbNullChar).FileInfo, [Is].Null)
+        Assert.That(New clsFileInfoEx(vbNullChar).ToString, [Is].Empty)
     End Sub
 
     <Test>
@@ -157,9 +162,26 @@ Public Class BaseLibraryTests
 
         Assert.That(oExcel.SaveAs(sFile), [Is].True)
         Assert.That(oExcel.CloseWorkbook(False), [Is].True)
+        Assert.That(oExcel.OpenWorkbook(sFile, bReadOnly:=True) AndAlso oExcel.oMyWorkBook.ReadOnly, [Is].True)
+        Assert.That(oExcel.CloseWorkbook(False), [Is].True)
         Dim dtImported As DataTable = oExcel.ImportSheetData(sFile, 1)
         Assert.That(dtImported.Rows.Cast(Of DataRow).Select(Function(oRow) String.Join(",", oRow.ItemArray)), [Is].EqualTo({"Name,Qty", "a.dgn,5", "b.dgn,"}))
         Assert.That(oExcel.IsFileOpen_SetWorkbook(sFile), [Is].False)
+        ' A sheet past the last one gives no rows.
+        Assert.That(oExcel.ImportSheetData(sFile, 9).Rows.Count, [Is].EqualTo(0))
+
+        ' ExportToExcel writes every column of the table, here six.
+        Dim dsExport As New DataSet
+        Dim dtExport As DataTable = dsExport.Tables.Add()
+        For Each sName As String In {"A", "B", "C", "D", "E", "F"}
+            dtExport.Columns.Add(sName)
+        Next
+        dtExport.Rows.Add("1", "2", "3", "4", "5", "6")
+        Dim sExport As String = Path.Combine(TestSetup.Folder, "export.xls")
+        Dim sError As String = Nothing
+        Assert.That(oExcel.ExportToExcel(sExport, dsExport, "Export", sError), [Is].True, sError)
+        Dim oExported As Excel.Worksheet = New Excel.Application().Workbooks.Open(sExport).Sheets(1)
+        Assert.That({oExported.Cells(1, 6).Value, oExported.Cells(2, 6).Value}, [Is].EqualTo({"F", "6"}))
         oExcel.Dispose()
     End Sub
 
@@ -213,6 +235,14 @@ Public Class BaseLibraryTests
         Assert.That(SendMail("to@example.org", Path.Combine(TestSetup.Folder, "missing.txt"), sSent), [Is].InstanceOf(Of Runtime.InteropServices.COMException))
         Assert.That(SendMail("nobody", "", sSent), [Is].InstanceOf(Of Runtime.InteropServices.COMException))
         Assert.That(sSent, [Is].Empty)
+        ' Without Outlook and Redemption (their stand-in out of reach) the error comes back too.
+        Dim sStandIn As String = GetType(Redemption.MAPIUtils).Assembly.Location
+        File.Move(sStandIn, sStandIn & ".hidden")
+        Try
+            Assert.That(SendMail("to@example.org", "", sSent), [Is].InstanceOf(Of Exception))
+        Finally
+            File.Move(sStandIn & ".hidden", sStandIn)
+        End Try
     End Sub
 
 End Class

@@ -44,14 +44,15 @@ Public Class FileListTests
         Dim oForm As Batch_DGN.Form1 = FilesTab("Drag and Drop")
         Dim oGrid As DataGridView = oForm.UserDGV_DragDrop.DataGridView1
         DropFiles(oGrid, "/x/a.dgn", "/x/b.dgn", "/x/c.dgn")
-        Dim oSource As Drawing.Rectangle = oGrid.GetCellDisplayRectangle(0, 0, False)
+        Dim oSource As Drawing.Rectangle = oGrid.GetCellDisplayRectangle(0, 1, False)
         Dim oTarget As Drawing.Rectangle = oGrid.GetCellDisplayRectangle(0, 2, False)
         TestSetup.Raise(oGrid, "OnMouseDown", New MouseEventArgs(MouseButtons.Left, 1, oSource.X + 5, oSource.Y + 5, 0))
         Dim oDrop As Drawing.Point = oGrid.PointToScreen(New Drawing.Point(oTarget.X + 5, oTarget.Y + 5))
-        Dim oData As New DataObject(oGrid.Rows(0))
-        TestSetup.Raise(oGrid, "OnDragOver", New DragEventArgs(oData, 1, oDrop.X, oDrop.Y, DragDropEffects.Move, DragDropEffects.None))
-        TestSetup.Raise(oGrid, "OnDragDrop", New DragEventArgs(oData, 1, oDrop.X, oDrop.Y, DragDropEffects.Move, DragDropEffects.Move))
-        Assert.That(GridValues(oGrid), [Is].EqualTo({"/x/b.dgn", "/x/c.dgn", "/x/a.dgn"}))
+        ' As in Windows Forms, the drop has the effect the list chose while the row was over it.
+        Dim oDrag As New DragEventArgs(New DataObject(oGrid.Rows(1)), 1, oDrop.X, oDrop.Y, DragDropEffects.Move, DragDropEffects.None)
+        TestSetup.Raise(oGrid, "OnDragOver", oDrag)
+        TestSetup.Raise(oGrid, "OnDragDrop", oDrag)
+        Assert.That(GridValues(oGrid), [Is].EqualTo({"/x/a.dgn", "/x/c.dgn", "/x/b.dgn"}))
     End Sub
 
     <Test>

@@ -84,7 +84,7 @@ Public Class BusinessObject
 
 		If Not BusinessRuleObject Is Nothing Then
 			' When TableName is blank, the rules check the dataset's first table instead.
-			If TableName.Trim = "" Then
+			If Trim(TableName) = "" Then
 				sTempTableName = ds.Tables(0).ToString
 			Else
 				sTempTableName = TableName

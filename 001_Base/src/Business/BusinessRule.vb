@@ -64,8 +64,8 @@ Public MustInherit Class BusinessRule
             End If
             sFieldType = dr(sSourceField).GetType.ToString
 
-            ' Empty means "" for strings and dates and 0 for Int32 and Decimal. A DBNull or any
-            ' other type falls to Case Else and counts as filled.
+            ' Empty means "" for strings and dates, 0 for Int32 and Decimal, and DBNull. Any other
+            ' type falls to Case Else and counts as filled.
             Select Case sFieldType
                 Case "System.String"
                     bIsEmpty = dr(sSourceField).ToString = ""
@@ -75,6 +75,8 @@ Public MustInherit Class BusinessRule
                     bIsEmpty = dr(sSourceField).ToString = ""
                 Case "System.Decimal"
                     bIsEmpty = CDec(dr(sSourceField)) = 0
+                Case "System.DBNull"
+                    bIsEmpty = True
                 Case Else
                     bIsEmpty = False
             End Select

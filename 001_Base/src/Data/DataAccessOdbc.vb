@@ -47,6 +47,9 @@ Public Class DataAccessOdbc
 		Catch ex As Exception
 			clsError.FormatErrorText(ex, command)
 			Return Nothing
+		Finally
+			' Fill leaves open a connection it found open. SaveDataSet's adapter opens it again.
+			If Not dbConnection Is Nothing Then dbConnection.Close()
 		End Try
 	End Function
 
@@ -81,6 +84,9 @@ Public Class DataAccessOdbc
         Catch ex As Exception
             clsError.FormatErrorText(ex, sSQL)
             Return 0
+        Finally
+            ' Closes the connection that OpenConnection opened.
+            If Not oCmd Is Nothing Then oCmd.Connection.Close()
         End Try
     End Function
 
@@ -101,6 +107,8 @@ Public Class DataAccessOdbc
         Catch ex As Exception
             clsError.FormatErrorText(ex, sSQL)
             Return 0
+        Finally
+            If Not oCmd Is Nothing Then oCmd.Connection.Close()
         End Try
     End Function
 
@@ -127,6 +135,7 @@ Public Class DataAccessOdbc
                 Next iCnt
                 trans.Commit()
             Catch e As Exception
+                clsError.FormatErrorText(e, sSQL(iCnt))
                 ' Errors from Rollback are swallowed so that -1 is still returned.
                 Try
                     trans.Rollback()
@@ -152,9 +161,10 @@ Public Class DataAccessOdbc
 
         Try
 			oCmd = New OdbcCommand(sSQL, oConn)
-			' An error or a DBNull result returns 0, and the error is not passed to clsError.
+			' An error or a DBNull result returns 0, and either is written to clsError.
 			Return CLng(oCmd.ExecuteScalar)
 		Catch ex As Exception
+            clsError.FormatErrorText(ex, sSQL)
             Return 0
         Finally
             ' Closes the connection that OpenConnection opened, on every path.
@@ -167,8 +177,14 @@ Public Class DataAccessOdbc
 
         cn = CType(OpenConnection(), OdbcConnection)
         Try
-            Return cn.GetSchema
+            ' An empty name returns the list of available schema collections.
+            If Len(sSQL) > 0 Then
+                Return cn.GetSchema(sSQL, sRestrictions)
+            Else
+                Return cn.GetSchema
+            End If
         Catch ex As Exception
+            clsError.FormatErrorText(ex, sSQL)
             Return Nothing
         Finally
             cn.Close()

@@ -69,6 +69,7 @@ Public Class DataAccessOleDb
 			' changed.
 			Return da.Update(ds, ds.Tables(0).ToString)
 		Catch ex As Exception
+			clsError.FormatErrorText(ex, "")
 			Return 0
 		End Try
     End Function
@@ -146,6 +147,7 @@ Public Class DataAccessOleDb
                 Next iCnt
                 trans.Commit()
             Catch e As Exception
+                clsError.FormatErrorText(e, sSQL(iCnt))
                 'Roll back if there is a problem
                 Try
                     ' Errors from Rollback are swallowed so that -1 is still returned.
@@ -190,12 +192,16 @@ Public Class DataAccessOleDb
 
         oConn = CType(OpenConnection(), OleDbConnection)
         oConn.Open()
-        ' An empty name returns the list of available schema collections.
-        If Len(sCollectionName) > 0 Then
-            Return oConn.GetSchema(sCollectionName, sRestrictions)
-        Else
-            Return oConn.GetSchema()
-        End If
+        Try
+            ' An empty name returns the list of available schema collections.
+            If Len(sCollectionName) > 0 Then
+                Return oConn.GetSchema(sCollectionName, sRestrictions)
+            Else
+                Return oConn.GetSchema()
+            End If
+        Finally
+            oConn.Close()
+        End Try
 
     End Function
 
