@@ -636,7 +636,8 @@ Partial Public Class Form1
 
         If File.Exists(m_sSpoolPath & m_sSplicedFileName) Then
             bRet = 1
-            SendFileToPrinter(Me.lstPlotDevices.Text, m_sSpoolPath & m_sSplicedFileName, bRet)
+            ' A file the printer did not take is kept.
+            If SendFileToPrinter(Me.lstPlotDevices.Text, m_sSpoolPath & m_sSplicedFileName, bRet) = False Then Exit Sub
 
             ' Forces finalization so handles held by released objects are freed before the spool
             ' file is deleted.

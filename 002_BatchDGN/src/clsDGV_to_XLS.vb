@@ -51,6 +51,8 @@ Public Class clsDGV_to_XLS
             ' still created.
             If iRows < 1 Then iRows = 1
 
+            ' Default titles are the header texts, in column order, so their cells are found by index.
+            Dim bTitlesFromHeaders As Boolean = sColumnTitles Is Nothing
             If sColumnTitles Is Nothing Then
                 'get the dgv col headertext in the same order
                 ReDim Preserve sColumnTitles(0)
@@ -133,10 +135,10 @@ Public Class clsDGV_to_XLS
                     ' the connection.
                     If Form1.btnExit.Text = "Exit" Then Exit Sub
                     RaiseEvent clsDGV_to_XLS_Event("Row: " & RecordsCount.ToString & " of " & dgv.Rows.Count.ToString)
-                    ' Rows go to sheet Ceiling(CurrentRowNo / 50000). The first data row has
-                    ' CurrentRowNo 2 and goes to sheet "1", and CurrentRowNo 50001 goes to sheet
-                    ' "2".
-                    CurrentSheetNo = CInt(Math.Ceiling(CurrentRowNo / 50000)).ToString
+                    ' Rows go to sheet Ceiling(CurrentRowNo / 65000), as the sheets were counted
+                    ' above. The first data row has CurrentRowNo 2 and goes to sheet "1", and
+                    ' CurrentRowNo 65001 goes to sheet "2".
+                    CurrentSheetNo = CInt(Math.Ceiling(CurrentRowNo / 65000)).ToString
                     sInsertValues = String.Empty
                     ' The command is reused for every row, so the previous row's parameters must
                     ' be dropped first.
@@ -147,13 +149,13 @@ Public Class clsDGV_to_XLS
                             ' OdbcCommand binds "?" placeholders by position, so parameters must
                             ' be added in column order. The "p" names play no part in binding.
                             sInsertValues = sInsertValues & "?,"
-                            ' Cells are looked up by column name, so each title must match a grid
-                            ' column name. A mismatch throws, and the catch below skips the whole
-                            ' row.
-                            If dgr.Cells(sColumnTitles(ii)).Value Is Nothing Then
+                            ' Given titles must match grid column names. A mismatch throws, and the
+                            ' catch below logs it and skips the whole row.
+                            Dim oCell As DataGridViewCell = If(bTitlesFromHeaders, dgr.Cells(ii), dgr.Cells(sColumnTitles(ii)))
+                            If oCell.Value Is Nothing Then
                                 cmd.Parameters.AddWithValue("p" & ii.ToString, String.Empty)
                             Else
-                                cmd.Parameters.AddWithValue("p" & ii.ToString, dgr.Cells(sColumnTitles(ii)).Value.ToString)
+                                cmd.Parameters.AddWithValue("p" & ii.ToString, oCell.Value.ToString)
                             End If
                         Next
                         sInsertValues = Mid(sInsertValues, 1, Len(sInsertValues) - 1)
@@ -171,7 +173,7 @@ Public Class clsDGV_to_XLS
                         cmd.ExecuteNonQuery()
 
                     Catch ex As Exception
-                        'nada
+                        Base.clsError.FormatErrorText(ex, insertSQL)
                     End Try
 
 
@@ -271,7 +273,8 @@ Public Class clsDGV_to_XLS
                     XLApp.ColorInterior(1, iColText.ToString, 15)
 
                     If iColText > 1 Then ReDim Preserve sColumnTitles(UBound(sColumnTitles) + 1)
-                    sColumnTitles(UBound(sColumnTitles)) = cl.HeaderText
+                    ' The header shows the header text; the cells are found by the column name.
+                    sColumnTitles(UBound(sColumnTitles)) = cl.Name
                 Next
             Next
         Else
@@ -310,9 +313,8 @@ Public Class clsDGV_to_XLS
             Try
                 For ii As Integer = 0 To UBound(sColumnTitles)
 
-                    ' A cell whose Value is Nothing throws here, and the catch leaves that cell
-                    ' and the rest of the row blank.
-                    XLApp.MyWorkBook.Sheets(CStr(sheetno)).Cells(linecount, ii + 1) = dgr.Cells(sColumnTitles(ii)).Value.ToString
+                    ' A cell whose Value is Nothing or DBNull is written empty.
+                    XLApp.MyWorkBook.Sheets(CStr(sheetno)).Cells(linecount, ii + 1) = dgr.Cells(sColumnTitles(ii)).Value & ""
                 Next
             Catch ex As Exception
                 'nada
@@ -391,7 +393,8 @@ Public Class clsDGV_to_XLS
                     XLApp.ColorInterior(1, iColText.ToString, 15)
 
                     If iColText > 1 Then ReDim Preserve sColumnTitles(UBound(sColumnTitles) + 1)
-                    sColumnTitles(UBound(sColumnTitles)) = cl.HeaderText
+                    ' The header shows the header text; the cells are found by the column name.
+                    sColumnTitles(UBound(sColumnTitles)) = cl.Name
                 Next
             Next
         Else
@@ -425,14 +428,14 @@ Public Class clsDGV_to_XLS
             Try
                 For ii As Integer = 0 To UBound(sColumnTitles)
 
-                    XLApp.MyWorkBook.Sheets(CStr(sheetno)).Cells(linecount, ii + 1) = dgr.Cells(sColumnTitles(ii)).Value.ToString
+                    XLApp.MyWorkBook.Sheets(CStr(sheetno)).Cells(linecount, ii + 1) = dgr.Cells(sColumnTitles(ii)).Value & ""
 
                     'now add links for the TFN numbers
                     If iLinkOnColumn1 = ii Or iLinkOnColumn2 = ii Then
                         ' The cell value serves as both address and display text. If adding the
                         ' link throws, the rest of that row stays blank.
                         XLApp.MyWorkBook.Sheets(CStr(sheetno)).Hyperlinks.Add(Anchor:=XLApp.MyWorkBook.Sheets(CStr(sheetno)).Cells(linecount, ii + 1), _
-                            Address:=dgr.Cells(sColumnTitles(ii)).Value.ToString, TextToDisplay:=dgr.Cells(sColumnTitles(ii)).Value.ToString)
+                            Address:=dgr.Cells(sColumnTitles(ii)).Value & "", TextToDisplay:=dgr.Cells(sColumnTitles(ii)).Value & "")
                     End If
 
                 Next

@@ -13,13 +13,15 @@ Public Class clsIonicZip
     Public Function DoZip(ByVal sFullPathFilesToZip() As String, ByVal sDestinationZipFile As String) As String
         Dim sFileToZip As String = ""
         Dim strError As String = ""
+        ' Each call zips only its own files, whatever an earlier call left in the archive.
+        m_oZip = New Ionic.Zip.ZipFile
         Try
             Dim iCount As Integer = 0
             For Each sFileToZip In sFullPathFilesToZip
                 iCount += 1
                 strError = AddFileNoPath(sFileToZip)
                 ' Stops at the first bad file without saving. Entries already added stay in the
-                ' archive object.
+                ' archive object until the next call.
                 If strError <> "" Then
                     Return strError
                 Else

@@ -251,9 +251,6 @@ Public Class clsMicroStation
     '-------------------------------------------------------------------------------------------------------------------------------------------
     Public Sub test6()
 
-        SendCommand("print colormode color;print pentable attach STD.tbl;print units mm;print boundary sheet")
-        SendCommand("print maximize;print execute")
-
         If Me.m_oDesignFile.Fence.IsDefined And Me.m_oMicroStation.ActiveModelReference.Type = 1 Then ' msdModelTypeDrawing 'D-Modell
         ElseIf Me.m_oDesignFile.Fence.IsDefined And Me.m_oMicroStation.ActiveModelReference.Type = 0 Then ' msdModelTypeNormal  'E-Modell
             ' This model can be printed when no sheet model is defined
@@ -261,19 +258,25 @@ Public Class clsMicroStation
             ' Model is active drawing model with sheet model defined
         Else
             ' Only a normal model without a fence, or a drawing model without an enabled sheet,
-            ' gets a message. All other cases pass silently.
+            ' gets a message and is not printed. All other cases pass silently.
             If Me.m_oDesignFile.Fence.IsDefined = False And Me.m_oMicroStation.ActiveModelReference.Type = 0 Then
                 ' Model is a checkmodel without visible sheet model
                 ' Check if a fence is set
                 MsgBox("Please Place a Fence Before Printing - 1")
+                Exit Sub
             Else
                 If Me.m_oMicroStation.ActiveModelReference.Type = 1 And Me.m_oMicroStation.ActiveModelReference.GetSheetDefinition.IsEnabled = False Then
                     ' Model is a drawing model w/o sheet model
                     ' Check if a fence is set
                     MsgBox("Please Place a Fence Before Printing - 2")
+                    Exit Sub
                 End If
             End If
         End If
+
+        ' Printed only once the checks above pass.
+        SendCommand("print colormode color;print pentable attach STD.tbl;print units mm;print boundary sheet")
+        SendCommand("print maximize;print execute")
 
 
     End Sub

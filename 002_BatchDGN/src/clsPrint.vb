@@ -157,6 +157,8 @@ Public Class clsPrint
         Next
         'here memory is freed 
         Marshal.FreeCoTaskMem(pUnmanagedBytes)
+        ' Closing the reader closes the file too, so it can be deleted.
+        br.Close()
         Return bSuccess
     End Function
 
@@ -169,7 +171,8 @@ Public Class clsPrint
         Dim icopy As Integer
 
         objFSO = CreateObject("Scripting.FileSystemObject")
-        For icopy = 1 To iCopies
+        ' The copy after the loop is the last of the iCopies copies.
+        For icopy = 2 To iCopies
             Call objFSO.Copyfile(szFileName, szPrinterName, True)
         Next
         IO.File.Copy(szFileName, szPrinterName, True)
@@ -327,15 +330,15 @@ Public Class clsPrint
     End Sub
 
     ''' <summary>
-    ''' Sends the spliced file as one copy and then deletes it. If the file does not exist, only a
-    ''' warning is logged.
+    ''' Sends the spliced file as one copy and then deletes it; a file the printer did not take is
+    ''' kept. If the file does not exist, only a warning is logged.
     ''' </summary>
     Public Shared Sub Spooling(ByVal sPrinterName As String)
         'spooling --> publish the print file
         If IO.File.Exists(m_sSpoolPath & m_sSplicedFileName) Then
 
-            'copy the file
-            SendFileToPrinter(sPrinterName, m_sSpoolPath & m_sSplicedFileName, 1)
+            'copy the file; a file that could not be sent is kept
+            If SendFileToPrinter(sPrinterName, m_sSpoolPath & m_sSplicedFileName, 1) = False Then Exit Sub
 
             'Cleaning the temporary data
             GC.Collect()
@@ -360,7 +363,8 @@ Public Class clsPrint
         m_sPathFileNameExt = sPathFileNameExt
 
         Try
-            ' Attached only around this Print call, so GraphicPrint draws the file set just above.
+            ' Attached only around this Print call, also when it fails, so GraphicPrint draws the file
+            ' set just above.
             AddHandler PrintDocument1.PrintPage, AddressOf GraphicPrint
 
             PrintDocument1.PrinterSettings.PrinterName = sPrinterName
@@ -375,12 +379,18 @@ Public Class clsPrint
                 End If
 
             Next R
+            ' The page is turned before printing starts, for a caller asking for landscape or for a
+            ' wide image; the page event is too late for it.
+            Using img As Image = Image.FromFile(sPathFileNameExt)
+                PrintDocument1.DefaultPageSettings.Landscape = bLandscape Or img.Width > img.Height
+            End Using
             PrintDocument1.Print()
-            RemoveHandler PrintDocument1.PrintPage, AddressOf GraphicPrint
             PrintGraphics = True
         Catch ex As Exception
             Base.clsError.FormatErrorText(ex, "")
             PrintGraphics = False
+        Finally
+            RemoveHandler PrintDocument1.PrintPage, AddressOf GraphicPrint
         End Try
     End Function
 
@@ -401,7 +411,7 @@ Public Class clsPrint
 
         'Position of drawing
         If (xRatio > 1) Or (yRatio > 1) Then
-            If (xRatio < yRatio) Then
+            If (xRatio > yRatio) Then
                 imgWidth = imgWidth / xRatio
                 imgHeight = imgHeight / xRatio
             Else
@@ -419,6 +429,7 @@ Public Class clsPrint
 
         'set graphic
         e.Graphics.DrawImage(img, 0, 0, CInt(imgWidth), CInt(imgHeight))
+        img.Dispose()
     End Sub
 #End Region
 

@@ -47,11 +47,20 @@ Public Class BatchTests
     ''' texts of the dialogs shown.
     ''' </summary>
     Private Shared Function RunBatch(ByVal oForm As Batch_DGN.Form1, Optional ByRef sDialogs As List(Of String) = Nothing, Optional ByVal oAnswers() As Action(Of Form) = Nothing) As String()
+        Dim sShown As List(Of String) = Nothing
+        RunBatch = Keyins(Sub() sShown = Press(oForm.btnStartBatch, If(oAnswers, New Action(Of Form)() {})))
+        sDialogs = sShown
+    End Function
+
+    ''' <summary>
+    ''' Runs the code given; returns the key-ins that MicroStation was sent meanwhile.
+    ''' </summary>
+    Private Shared Function Keyins(ByVal oRun As Action) As String()
         Dim oKeyins As New StringWriter
         Dim oConsole As TextWriter = Console.Out
         Console.SetOut(oKeyins)
         Try
-            sDialogs = Press(oForm.btnStartBatch, If(oAnswers, New Action(Of Form)() {}))
+            oRun()
         Finally
             Console.SetOut(oConsole)
         End Try
@@ -89,6 +98,49 @@ Public Class BatchTests
         Dim sKeyins() As String = RunBatch(oForm)
         Assert.That(sKeyins, [Is].EqualTo({"print printername Plotter", "print papername " & oForm.lstMediaSizes.Text, "print execute "}))
         Assert.That(Results(oForm), [Is].EqualTo({"Printed OK."}))
+    End Sub
+
+    <Test>
+    Public Sub FencePrint_OfAModelWithoutAFence_AsksForOneAndPrintsNothing()
+        Dim sFiles() As String = TestSetup.MakeFiles("fence", "a.dgn")
+        Dim oMicroStation As New Batch_DGN.clsMicroStation
+        Assert.That(oMicroStation.StartOrAttach() AndAlso oMicroStation.OpenDesignFile(sFiles(0)), [Is].True)
+        Using oDialogs As New DialogAnswerer
+            Assert.That(Keyins(Sub() oMicroStation.test6()), [Is].Empty)
+            Assert.That(oDialogs.Texts, [Is].EqualTo({"Please Place a Fence Before Printing - 1"}))
+        End Using
+    End Sub
+
+    <Test>
+    Public Sub PrintGraphics_TurnsThePageForAWideImage_FitsTheImageInTheMargins_AndLeavesTheDocument()
+        Dim sImage As String = Path.Combine(TestSetup.Folder, "wide.png")
+        Using oImage As New Drawing.Bitmap(2000, 500)
+            oImage.SetResolution(100, 100)
+            Using oGraphics As Drawing.Graphics = Drawing.Graphics.FromImage(oImage)
+                oGraphics.Clear(Drawing.Color.Black)
+            End Using
+            oImage.Save(sImage)
+        End Using
+        ' The page is drawn into a preview instead of going to the plotter.
+        Dim oController As Drawing.Printing.PrintController = Batch_DGN.clsPrint.PrintDocument1.PrintController
+        Dim oPreview As New Drawing.Printing.PreviewPrintController
+        Batch_DGN.clsPrint.PrintDocument1.PrintController = oPreview
+        Dim oPage As Drawing.Bitmap
+        Try
+            Assert.That(Batch_DGN.clsPrint.PrintGraphics(sImage, "Plotter", "Letter", False), [Is].True)
+            ' A wide image on a landscape page, 9 by 6.5 inches inside the margins: 9 by 2.25 inches.
+            oPage = CType(oPreview.GetPreviewPageInfo().Single().Image, Drawing.Bitmap)
+            Assert.That(oPage.GetPixel(700, 100).ToArgb, [Is].EqualTo(Drawing.Color.Black.ToArgb))
+            Assert.That(oPage.GetPixel(100, 300).ToArgb, [Is].EqualTo(Drawing.Color.White.ToArgb))
+            ' A print that fails leaves no drawing behind on the document: the next page is blank.
+            Assert.That(Batch_DGN.clsPrint.PrintGraphics(sImage, "No such printer", "Letter", False), [Is].False)
+            Batch_DGN.clsPrint.PrintDocument1.PrinterSettings.PrinterName = "Plotter"
+            Batch_DGN.clsPrint.PrintDocument1.Print()
+            oPage = CType(oPreview.GetPreviewPageInfo().Single().Image, Drawing.Bitmap)
+            Assert.That(oPage.GetPixel(100, 100).ToArgb, [Is].EqualTo(Drawing.Color.White.ToArgb))
+        Finally
+            Batch_DGN.clsPrint.PrintDocument1.PrintController = oController
+        End Try
     End Sub
 
     <Test>
@@ -133,6 +185,11 @@ Public Class BatchTests
         Assert.That(ZipEntries(Path.Combine(sOut, "a.zip")), [Is].EqualTo({"a.dgn"}))
         Assert.That(ZipEntries(Path.Combine(sOut, "b.zip")), [Is].EqualTo({"b.dgn"}))
         Assert.That(File.Exists(Path.Combine(sOut, "missing.zip")), [Is].False)
+        ' Zipping again after a call that stopped at a missing file zips only the new call's files.
+        Dim oZip As New Batch_DGN.clsIonicZip
+        Assert.That(oZip.DoZip({sFiles(0), Path.Combine(TestSetup.Folder, "zip", "missing.dgn")}, Path.Combine(sOut, "stopped.zip")), [Is].EqualTo("File Not Found"))
+        Assert.That(oZip.DoZip({sFiles(1)}, Path.Combine(sOut, "again.zip")), [Is].Empty)
+        Assert.That(ZipEntries(Path.Combine(sOut, "again.zip")), [Is].EqualTo({"b.dgn"}))
 
         oForm = ZipTab(sOut, sFiles)
         oForm.radUseThisName.Checked = True

@@ -48,6 +48,32 @@ Public Class ExcelTests
     End Sub
 
     <Test>
+    Public Sub ExportToExcel_OfAGridWithHeaderTextsOfItsOwnAndAnEmptyCell_WritesEveryCell()
+        Dim oForm As Batch_DGN.Form1 = MainForm()
+        Dim oGrid As New DataGridView With {.AllowUserToAddRows = False}
+        oGrid.Columns.Add("colPath", "Path and File Name")
+        oGrid.Columns.Add("colStatus", "Status")
+        oGrid.Columns.Add("colDate", "Date")
+        oGrid.Rows.Add("/x/a.dgn", Nothing, "today")
+        Dim oExporter As New Batch_DGN.clsDGV_to_XLS
+        ' As during an export from the window, the Exit button reads Cancel.
+        oForm.btnExit.Text = "Cancel"
+        Try
+            For Each bLinks As Boolean In {False, True}
+                Using oDialogs As New DialogAnswerer
+                    If bLinks Then oExporter.WriteDataGridViewToXLS_COM(oGrid, -1, -1) Else oExporter.WriteDataGridViewToXLS_COM(oGrid)
+                    Assert.That(oDialogs.Texts, [Is].EqualTo({"Finished exporting to Excel."}))
+                End Using
+                Dim oSheet As Excel.Worksheet = NewestWorkbook().Sheets("1")
+                Assert.That({Column(oSheet, 1), Column(oSheet, 2), Column(oSheet, 3)}, [Is].EqualTo({New String() {"Path and File Name", "/x/a.dgn"}, New String() {"Status", Nothing}, New String() {"Date", "today"}}))
+            Next
+        Finally
+            oForm.btnExit.Text = "Exit"
+            oGrid.Dispose()
+        End Try
+    End Sub
+
+    <Test>
     Public Sub ExportToExcel_OfAnEmptyList_SaysThereIsNothing()
         Dim oForm As Batch_DGN.Form1 = FilesTab("Drag and Drop")
         Assert.That(Press(oForm.btnExportToExcelDragDrop), [Is].EqualTo({"There is nothing to export!"}))
