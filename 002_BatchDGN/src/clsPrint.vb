@@ -363,8 +363,8 @@ Public Class clsPrint
         m_sPathFileNameExt = sPathFileNameExt
 
         Try
-            ' Attached only around this Print call, also when it fails, so GraphicPrint draws the file
-            ' set just above.
+            ' Attached only around this Print call, and detached again when it fails too, so GraphicPrint
+            ' draws the file set just above.
             AddHandler PrintDocument1.PrintPage, AddressOf GraphicPrint
 
             PrintDocument1.PrinterSettings.PrinterName = sPrinterName
