@@ -87,8 +87,6 @@ Public Class clsExcel
 
 			Dim aExcelProcesses As System.Diagnostics.Process() 'To hold all whichever Excel processes that are running
 
-			Dim miExcelProcessCounter As Integer
-
 			aExcelProcesses = System.Diagnostics.Process.GetProcessesByName("EXCEL")
 
 			' UBound of an empty process array is -1, meaning no Excel is running.
@@ -120,8 +118,8 @@ Public Class clsExcel
 					m_oExcelApp.DisplayAlerts = bDisplayAlerts
 					m_oExcelApp.Interactive = bInteractive
 					m_oExcelApp.Visible = bVisible
-					Me.m_oMyWorkBook = CType(m_oExcelApp.ActiveWorkbook, Object)
-					Me.m_oMySheet = CType(Me.m_oMyWorkBook.ActiveSheet, Object)
+					Me.m_oMyWorkBook = m_oExcelApp.ActiveWorkbook
+					Me.m_oMySheet = Me.m_oMyWorkBook.ActiveSheet
 				End If
 
 				Return (1)
@@ -141,8 +139,8 @@ Public Class clsExcel
 				If m_oExcelApp.ActiveWorkbook Is Nothing Then
 					AddWorkbook()
 				End If
-				Me.m_oMyWorkBook = CType(m_oExcelApp.ActiveWorkbook, Object)
-				Me.m_oMySheet = CType(Me.m_oMyWorkBook.ActiveSheet, Object)
+				Me.m_oMyWorkBook = m_oExcelApp.ActiveWorkbook
+				Me.m_oMySheet = Me.m_oMyWorkBook.ActiveSheet
 				' Returns the number of Excel processes found. Callers get 0 on failure and 1 for
 				' a single or newly started instance.
 				Return (UBound(aExcelProcesses) + 1)
@@ -233,7 +231,6 @@ Public Class clsExcel
 
 	Public Function StartExcel(ByVal bDisplayAlerts As Boolean, ByVal bInteractive As Boolean, ByVal bVisible As Boolean) As Boolean
 		Dim oStartExcelException As Exception
-		Dim s As String
 		Try
 			m_oExcelApp = CreateObject("Excel.Application")
 			If m_oExcelApp Is Nothing Then
@@ -243,19 +240,18 @@ Public Class clsExcel
 				m_oExcelApp.Interactive = bInteractive
 				m_oExcelApp.Visible = bVisible
 
-				Me.m_oMyWorkBook = CType(m_oExcelApp.ActiveWorkbook, Object)
+				Me.m_oMyWorkBook = m_oExcelApp.ActiveWorkbook
 
 				If Me.m_oMyWorkBook Is Nothing Then
 					m_oExcelApp.workbooks.add
 					' A fresh GUID caption makes this instance's window title unique, so
 					' CloseTHISExcelSession can find it with FindWindow. It is set only when a
 					' workbook had to be added.
-					s = System.Guid.NewGuid.ToString()
-					m_oExcelApp.Caption = s.ToUpper
-					Me.m_oMyWorkBook = CType(m_oExcelApp.ActiveWorkbook, Object)
+					m_oExcelApp.Caption = System.Guid.NewGuid.ToString().ToUpper
+					Me.m_oMyWorkBook = m_oExcelApp.ActiveWorkbook
 				End If
 
-				Me.m_oMySheet = CType(Me.m_oMyWorkBook.ActiveSheet, Object)
+				Me.m_oMySheet = Me.m_oMyWorkBook.ActiveSheet
 
 				Return (True)
 			End If
@@ -266,7 +262,6 @@ Public Class clsExcel
 	End Function
 	Public Function QuitExcel() As Boolean
 		Try
-			Dim iStartCount As Integer
 			If m_oExcelApp Is Nothing Then
 				Return (True)
 			Else
@@ -281,7 +276,7 @@ Public Class clsExcel
 	Public Function OpenWorkbook(ByVal sFileName As String, Optional ByVal bUpdateLinks As Boolean = False, Optional ByVal bReadOnly As Boolean = False, Optional ByVal sFormat As String = "", Optional ByVal sPassword As String = "", Optional ByVal sWriteResPassword As String = "", Optional ByVal bIgnoreReadOnlyRecommended As Boolean = True) As Boolean
 		Try
 			' An empty format is left out, so Excel uses its own.
-			Me.m_oMyWorkBook = CType(m_oExcelApp.Workbooks.Open(sFileName, UpdateLinks:=bUpdateLinks, ReadOnly:=bReadOnly, Format:=IIf(sFormat = "", System.Type.Missing, sFormat), Password:=sPassword, WriteResPassword:=sWriteResPassword, IgnoreReadOnlyRecommended:=bIgnoreReadOnlyRecommended), Object)
+			Me.m_oMyWorkBook = m_oExcelApp.Workbooks.Open(sFileName, UpdateLinks:=bUpdateLinks, ReadOnly:=bReadOnly, Format:=IIf(sFormat = "", System.Type.Missing, sFormat), Password:=sPassword, WriteResPassword:=sWriteResPassword, IgnoreReadOnlyRecommended:=bIgnoreReadOnlyRecommended)
 			If m_oMyWorkBook Is Nothing Then
 				Return (False)
 			Else
@@ -296,12 +291,12 @@ Public Class clsExcel
 		Try
 			Me.m_oMyWorkBook = Nothing
 			If sOpenedWorkBookName <> "" Then
-				Me.m_oMyWorkBook = CType(m_oExcelApp.Workbooks(sOpenedWorkBookName), Object)
+				Me.m_oMyWorkBook = m_oExcelApp.Workbooks(sOpenedWorkBookName)
 			Else
-				Me.m_oMyWorkBook = CType(m_oExcelApp.ActiveWorkbook, Object)
+				Me.m_oMyWorkBook = m_oExcelApp.ActiveWorkbook
 			End If
 			' If no workbook was found, reading ActiveSheet throws and the Catch returns False.
-			Me.m_oMySheet = CType(Me.m_oMyWorkBook.ActiveSheet, Object)
+			Me.m_oMySheet = Me.m_oMyWorkBook.ActiveSheet
 			If m_oMyWorkBook Is Nothing Then
 				Return (False)
 			Else
@@ -313,13 +308,13 @@ Public Class clsExcel
 	End Function
 #Region " Enumerations "
 	Public Function GetAllWorkbooks() As Object()
-		Dim m__oCollectionObj As Object
+		Dim oWorkbook As Object
 		' The array is always one slot ahead. Each item fills the last slot, and then one more
 		' slot is added.
 		Dim aWorkbookList(0) As Object
 		If Not m_oExcelApp Is Nothing Then
-			For Each m__oCollectionObj In m_oExcelApp.Workbooks
-				aWorkbookList(UBound(aWorkbookList)) = m__oCollectionObj
+			For Each oWorkbook In m_oExcelApp.Workbooks
+				aWorkbookList(UBound(aWorkbookList)) = oWorkbook
 				ReDim Preserve aWorkbookList(UBound(aWorkbookList) + 1)
 			Next
 		End If
@@ -329,14 +324,14 @@ Public Class clsExcel
 		GetAllWorkbooks = aWorkbookList
 	End Function
 	Public Function IsFileOpen_SetWorkbook(ByVal sFileName As String) As Boolean
-		Dim m__oCollectionObj As Object
+		Dim oWorkbook As Object
 		' Only the file name is compared, because Workbook.Name holds no folder. A match becomes
 		' the current workbook.
 		sFileName = Path.GetFileName(sFileName)
 		If Not m_oExcelApp Is Nothing Then
-			For Each m__oCollectionObj In m_oExcelApp.Workbooks
-				If sFileName = m__oCollectionObj.Name Then
-					m_oMyWorkBook = m__oCollectionObj
+			For Each oWorkbook In m_oExcelApp.Workbooks
+				If sFileName = oWorkbook.Name Then
+					m_oMyWorkBook = oWorkbook
 					Return (True)
 				End If
 			Next
@@ -344,10 +339,10 @@ Public Class clsExcel
 		Return (False)
 	End Function
 	Public Function GetAllSheets() As Object()
-		Dim m__oCollectionObj As Object
+		Dim oSheet As Object
 		Dim aSheetList(0) As Object
-		For Each m__oCollectionObj In Me.m_oMyWorkBook.Sheets
-			aSheetList(UBound(aSheetList)) = m__oCollectionObj
+		For Each oSheet In Me.m_oMyWorkBook.Sheets
+			aSheetList(UBound(aSheetList)) = oSheet
 			ReDim Preserve aSheetList(UBound(aSheetList) + 1)
 		Next
 		ReDim Preserve aSheetList(UBound(aSheetList) - 1)
@@ -357,9 +352,9 @@ Public Class clsExcel
 		m_oMySheet = Nothing
 		' An empty name selects the active sheet.
 		If sSheetName <> "" Then
-			Me.m_oMySheet = CType(Me.m_oMyWorkBook.Sheets(sSheetName), Object)
+			Me.m_oMySheet = Me.m_oMyWorkBook.Sheets(sSheetName)
 		Else
-			Me.m_oMySheet = CType(Me.m_oMyWorkBook.ActiveSheet, Object)
+			Me.m_oMySheet = Me.m_oMyWorkBook.ActiveSheet
 		End If
 		If m_oMySheet Is Nothing Then
 			Return (False)
@@ -371,9 +366,9 @@ Public Class clsExcel
 		m_oMySheet = Nothing
 		' Zero or a negative number selects the active sheet.
 		If iSheetNumber > 0 Then
-			Me.m_oMySheet = CType(Me.m_oMyWorkBook.Sheets(iSheetNumber), Object)
+			Me.m_oMySheet = Me.m_oMyWorkBook.Sheets(iSheetNumber)
 		Else
-			Me.m_oMySheet = CType(Me.m_oMyWorkBook.ActiveSheet, Object)
+			Me.m_oMySheet = Me.m_oMyWorkBook.ActiveSheet
 		End If
 		If m_oMySheet Is Nothing Then
 			Return (False)
@@ -383,17 +378,16 @@ Public Class clsExcel
 	End Function
 	Public Function GetSheet(Optional ByRef iSheetNumber As Short = 0, Optional ByRef sSheetName As String = "") As Boolean
 		Try
-			Dim aValue() As String
 			Me.m_oMySheet = Nothing
 			' A positive sheet number takes precedence over the name. Neither given means the
 			' active sheet.
 			If iSheetNumber > 0 Then
-				Me.m_oMySheet = CType(Me.m_oMyWorkBook.Sheets(iSheetNumber), Object)
+				Me.m_oMySheet = Me.m_oMyWorkBook.Sheets(iSheetNumber)
 			Else
 				If sSheetName <> "" Then
-					Me.m_oMySheet = CType(Me.m_oMyWorkBook.Sheets(sSheetName), Object)
+					Me.m_oMySheet = Me.m_oMyWorkBook.Sheets(sSheetName)
 				Else
-					Me.m_oMySheet = CType(Me.m_oMyWorkBook.ActiveSheet, Object)
+					Me.m_oMySheet = Me.m_oMyWorkBook.ActiveSheet
 				End If
 			End If
 			If m_oMySheet Is Nothing Then
@@ -406,7 +400,6 @@ Public Class clsExcel
 		End Try
 	End Function
 	Public Function ReadColumn(ByRef sColumn As String, ByRef sValuesRead() As String, Optional ByRef iStartAtRow As Integer = 0, Optional ByRef iLastRowNumber As Integer = 0) As Boolean
-		Dim iRowReadCounter As Integer
 		If Me.m_oMySheet Is Nothing = False Then
 			' Start values below 1 are clamped to 1 and written back to the caller.
 			If iStartAtRow < 1 Then iStartAtRow = 1
@@ -416,9 +409,8 @@ Public Class clsExcel
 					' Reading UsedRange first makes Excel refresh its record of the used area, so
 					' SpecialCells(xlLastCell) below does not report a stale last cell.
 					Me.m_oExcelApp.Workbooks(Me.m_oMyWorkBook.Name).Worksheets(Me.m_oMySheet.Name).UsedRange
-					' 11 is xlLastCell. The row found here is written back to the caller through
-					' ByRef.
-					iLastRowNumber = Me.m_oMySheet.Cells.SpecialCells(11).Row
+					' The row found here is written back to the caller through ByRef.
+					iLastRowNumber = Me.m_oMySheet.Cells.SpecialCells(xlLastCell).Row
 				End If
 			Catch oNoCellFound As Exception
 				MsgBox("Error: cannot read Excel file. Please make sure the sheet is not protected!")
@@ -445,10 +437,6 @@ Public Class clsExcel
 
 	Public Function ReadColumn(ByRef sColumn As String, ByRef dtValuesRead As System.Data.DataTable, Optional ByRef iStartAtRow As Integer = 0, Optional ByRef iLastRowNumber As Integer = 0) As Boolean
 		Dim oRowReaded As System.Data.DataRow
-		Dim iRowReadCounter As Integer
-
-		Dim iCounter As Integer
-
 
 		If Me.m_oMySheet Is Nothing = False Then
 			If iStartAtRow < 1 Then iStartAtRow = 1
@@ -456,7 +444,7 @@ Public Class clsExcel
 			Try
 				If iLastRowNumber < 1 Then
 					Me.m_oExcelApp.Workbooks(Me.m_oMyWorkBook.Name).Worksheets(Me.m_oMySheet.Name).UsedRange
-					iLastRowNumber = Me.m_oMySheet.Cells.SpecialCells(11).Row
+					iLastRowNumber = Me.m_oMySheet.Cells.SpecialCells(xlLastCell).Row
 				End If
 			Catch oNoCellFound As Exception
 				MsgBox("Error: cannot read Excel file. Please make sure the sheet is not protected!")
@@ -472,9 +460,7 @@ Public Class clsExcel
 			' columns. Each sheet row adds one DataRow and fills column 0 only.
 			If dtValuesRead.Columns.Count = 0 Then dtValuesRead.Columns.Add(sColumn)
 
-			iRowReadCounter = -1
 			For iRow = iStartAtRow To iLastRowNumber
-				iRowReadCounter += 1
 				oRowReaded = dtValuesRead.Rows.Add()
 				oRowReaded(0) = Me.m_oMySheet.Range(sColumn & iRow).Value2
 				If oRowReaded(0) Is Nothing Then
@@ -489,15 +475,13 @@ Public Class clsExcel
 	Public Function GetLastRow(ByVal sSheetName As String) As Integer
 		Try
 			Me.m_oExcelApp.Workbooks(Me.m_oMyWorkBook.Name).Worksheets(sSheetName).UsedRange
-			Return (Me.m_oExcelApp.Workbooks(Me.m_oMyWorkBook.Name).Worksheets(sSheetName).Cells.SpecialCells(11).Row)
+			Return (Me.m_oExcelApp.Workbooks(Me.m_oMyWorkBook.Name).Worksheets(sSheetName).Cells.SpecialCells(xlLastCell).Row)
 		Catch oNoCellFound As Exception
 			' Any failure, such as an unknown sheet name, yields 1.
 			GetLastRow = 1
 		End Try
 	End Function
 	Public Function ReadRow(ByRef sRow As String, ByRef sValuesRead() As String, Optional ByRef iStartAtColumn As Integer = 0, Optional ByRef iLastColumnNumber As Integer = 0) As Boolean
-		Dim iColumnReaded As Integer
-		Dim iCellReadCounter As Integer
 		Dim sColumForRow As String
 		If Me.m_oMySheet Is Nothing = False Then
 			If iStartAtColumn < 1 Then iStartAtColumn = 1
@@ -505,7 +489,7 @@ Public Class clsExcel
 			Try
 				If iLastColumnNumber < 1 Then
 					Me.m_oExcelApp.Workbooks(Me.m_oMyWorkBook.Name).Worksheets(Me.m_oMySheet.Name).UsedRange
-					iLastColumnNumber = Me.m_oMySheet.Cells.SpecialCells(11).Column
+					iLastColumnNumber = Me.m_oMySheet.Cells.SpecialCells(xlLastCell).Column
 				End If
 			Catch oNoCellFound As Exception
 				MsgBox("Error: cannot read Excel file. Please make sure the sheet is not protected and that the selection is not a chart!")
@@ -535,7 +519,7 @@ Public Class clsExcel
 			Try
 				If iLastColumnNumber < 1 Then
 					Me.m_oExcelApp.Workbooks(Me.m_oMyWorkBook.Name).Worksheets(Me.m_oMySheet.Name).UsedRange
-					iLastColumnNumber = Me.m_oMySheet.Cells.SpecialCells(11).Column
+					iLastColumnNumber = Me.m_oMySheet.Cells.SpecialCells(xlLastCell).Column
 				End If
 			Catch oNoCellFound As Exception
 				MsgBox("Error: cannot read Excel file. Please make sure the sheet is not protected and that the selection is not a chart!")
@@ -590,17 +574,17 @@ Public Class clsExcel
 		End With
 	End Sub
 	Public Function ColumnLetter(ByVal ColumnNumber As Integer) As String
-		Dim m_lReminder As Long
+		Dim lRemainder As Long
 		ColumnLetter = ""
 		While ColumnNumber <> 0
 			' The 1 + (n - 1) Mod 26 form keeps the digit in the range 1 to 26, so multiples of 26
 			' map to "Z" rather than to a zero digit.
-			m_lReminder = 1 + (ColumnNumber - 1) Mod 26
-			ColumnNumber = (ColumnNumber - m_lReminder) \ 26
+			lRemainder = 1 + (ColumnNumber - 1) Mod 26
+			ColumnNumber = (ColumnNumber - lRemainder) \ 26
 			' Bijective base 26, so there is no zero digit. For 28, the remainder is 1 + (27 Mod
 			' 26) = 2, giving "B", and the number becomes (28 - 2) \ 26 = 1, giving "A", so the
 			' result is "AB". For 26, the result is "Z". Zero gives "".
-			ColumnLetter = Chr(64 + m_lReminder) & ColumnLetter
+			ColumnLetter = Chr(64 + lRemainder) & ColumnLetter
 		End While
 	End Function
 	Public Function CommentGetText(ByRef iRow As Integer, ByRef iColumn As Integer) As String
@@ -633,13 +617,13 @@ Public Class clsExcel
 			' An empty workbook or sheet name produces the matching "not found" message. An
 			' exception returns "", and success returns "OK".
 			If sOpenedWorkBookName <> "" Then
-				Me.m_oMyWorkBook = CType(m_oExcelApp.Workbooks(sOpenedWorkBookName), Object)
+				Me.m_oMyWorkBook = m_oExcelApp.Workbooks(sOpenedWorkBookName)
 			End If
 			If m_oMyWorkBook Is Nothing Then
 				Return ("Excel file not found.")
 			End If
 			If sSheetName <> "" Then
-				Me.m_oMySheet = CType(Me.m_oMyWorkBook.Sheets(sSheetName), Object)
+				Me.m_oMySheet = Me.m_oMyWorkBook.Sheets(sSheetName)
 			End If
 			If m_oMySheet Is Nothing Then
 				Return ("Excel sheet not found.")
@@ -687,7 +671,7 @@ Public Class clsExcel
 		End Try
 
 		If sSheetName = "" Then
-			Dim oSchemaTable As New System.Data.DataTable
+			Dim oSchemaTable As System.Data.DataTable
 			oSchemaTable = oConnection.GetOleDbSchemaTable(System.Data.OleDb.OleDbSchemaGuid.Tables, Nothing)
 			If oSchemaTable Is Nothing = False OrElse oSchemaTable.Rows.Count > 0 Then
 				For i As Integer = 0 To oSchemaTable.Rows.Count - 1
@@ -776,9 +760,9 @@ Public Class clsExcel
 				objApp.AlertBeforeOverwriting = False
 				objApp.DisplayAlerts = False
 				objBook = objApp.Workbooks.Add(System.Type.Missing)
-				' The seventh argument is AccessMode, and 1 is xlNoChange. Saving here fixes the
-				' target path, so the later Save writes to a_sFilename.
-				objBook.SaveAs(a_sFilename, , , , , , 1, , , , )
+				' The seventh argument is AccessMode. Saving here fixes the target path, so the later
+				' Save writes to a_sFilename.
+				objBook.SaveAs(a_sFilename, , , , , , xlNoChange, , , , )
 
 				objSheet = objApp.ActiveWorkbook.ActiveSheet
 				sRange = "A1"
@@ -999,30 +983,29 @@ Public Class clsExcel
 	Sub AutoFitMergedCellRowHeight(ByVal sRange As String)
 		Try
 
-			Dim fRunningWidth As Single, fRunningHeight As Single
+			Dim fRunningWidth As Single
 			Dim fCurrentRowHeight As Single, fCurrentColWidth As Single
-			Dim vCell As Object, vRng As Object
-			Dim lCurrentRow As Long, lCurrentCol As Long
+			Dim vCell As Object
 
-			Dim fFinalCol As Single, fFinalRow As Single
+			Dim fFinalRow As Single
 
-			Dim ff_rng As Object
-			ff_rng = m_oMySheet.Range(sRange)
+			Dim oRange As Object
+			oRange = m_oMySheet.Range(sRange)
 
 			' Excel does not auto-fit row height for merged cells. The merge is undone
 			' temporarily, the first column is widened to the merged width, and that height is
 			' measured.
-			If ff_rng.MergeCells Then
-				With ff_rng.Cells(1, 1).MergeArea
+			If oRange.MergeCells Then
+				With oRange.Cells(1, 1).MergeArea
 					' Only single-row merges with wrapped text are handled. Anything else is left
 					' unchanged.
 					If (.Rows.Count = 1) And (.WrapText = True) Then
 						'Get the current dimensions of the merged range
 						fCurrentRowHeight = .RowHeight
-						fCurrentColWidth = ff_rng.ColumnWidth
+						fCurrentColWidth = oRange.ColumnWidth
 
 						'Add up the widths of all cells in the merged range
-						For Each vCell In ff_rng.cells
+						For Each vCell In oRange.cells
 
 							' Widths are summed over sRange itself, so sRange must span the whole
 							' merged area for the total to match.
@@ -1060,7 +1043,6 @@ Public Class clsExcel
 	Sub SetColumnWidthMM(ColNo As Long, mmWidth As Integer)
 
 		Dim ColWidthPoints As Single
-		Dim TestValue As Single
 
 		' Column ColNo + 1 is measured, so the last column allowed is 255.
 		If ColNo < 1 Or ColNo > 255 Then Exit Sub
@@ -1124,7 +1106,7 @@ Public Class clsExcel
 		System.GC.Collect()
 	End Sub
 	Private Sub loadExcel()
-		Me.m_oExcelApp = CType(CreateObject("Excel.Application"), Object)
+		Me.m_oExcelApp = CreateObject("Excel.Application")
 		If m_oExcelApp Is Nothing Then
 			Throw New Exception("The Excel libarary could not be loaded. You may an incorrect version of Excel installed. Please consult your system administrator. The instantiation failed without an exception.")
 		Else
