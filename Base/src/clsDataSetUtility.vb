@@ -100,7 +100,7 @@ Public Module clsDataSetUtility
     End Sub
 
     Function DgvToDt(ByVal dgv As DataGridView) As DataTable
-        Dim dt As DataTable = New DataTable
+        Dim dt As DataTable
         ' A DataTable data source is returned as the same instance, so changes to the result reach
         ' the grid's table.
         dt = TryCast(dgv.DataSource, DataTable)
@@ -327,30 +327,27 @@ Public Module clsDataSetUtility
     End Function
 
     Function FindRowIndexAndSort(ByVal dtTable As DataTable, ByVal sColumnName As String, ByVal sValue As String) As Integer
-        Dim iRow As Integer
         ' The sort stays on DefaultView after return. The index is a position in that sorted view,
         ' not in dt.Rows, and is -1 when the value is absent.
         dtTable.DefaultView.Sort = sColumnName
-        iRow = dtTable.DefaultView.Find(sValue)
-        Return iRow
+        Return dtTable.DefaultView.Find(sValue)
     End Function
 
     Function FindRowIndexAndSortTable(ByRef Table As DataTable, ByVal ColumnName As String, ByVal Value As String) As Integer
-        Dim ColumnIndex As Integer
+        Dim RowIndex As Integer
         Dim objView As DataView
 
         objView = Table.DefaultView
         objView.Sort = ColumnName
         SortTable(Table, ColumnName)
-        ColumnIndex = objView.Find(Value)
+        RowIndex = objView.Find(Value)
 
-        Return ColumnIndex
+        Return RowIndex
     End Function
 
     Sub SortTable(ByRef mytable As DataTable, ByVal column As String)
         Dim rows() As DataRow
-        Dim tempTable As New DataTable
-        tempTable = mytable.Copy
+        Dim tempTable As DataTable = mytable.Copy
         mytable.Clear()
         ' Select with no state filter returns current rows only, so rows marked Deleted are not
         ' reimported. ImportRow keeps each row's state and original values.
@@ -362,14 +359,14 @@ Public Module clsDataSetUtility
     End Sub
 
     Function LocateValueInColumn(ByVal Table As DataTable, ByVal ColumnName As String, ByVal Value As String) As Integer
-        Dim ColumnIndex As Integer
+        Dim RowIndex As Integer
         Dim objView As DataView
 
         objView = Table.DefaultView
         objView.Sort = ColumnName
-        ColumnIndex = objView.Find(Value)
+        RowIndex = objView.Find(Value)
 
-        Return ColumnIndex
+        Return RowIndex
     End Function
 
     Function GetRowCount(ByVal Grid As DataGridView) As Integer
@@ -384,16 +381,12 @@ Public Module clsDataSetUtility
     Function GetSelectedRowsCount(ByVal Grid As DataGridView) As Integer
         If Grid.AllowUserToAddRows Then
 
-            Dim lastRow As DataGridViewRow = Grid.Rows(Grid.Rows.Count - 1)
-
             ' With AllowUserToAddRows the last row is the placeholder, and a selected placeholder
             ' is not counted.
             If Grid.Rows(Grid.Rows.Count - 1).Selected Then
-                Dim rowCount As Integer = Grid.Rows.GetRowCount(DataGridViewElementStates.Selected) - 1
-                Return rowCount
+                Return Grid.Rows.GetRowCount(DataGridViewElementStates.Selected) - 1
             Else
-                Dim rowCount As Integer = Grid.Rows.GetRowCount(DataGridViewElementStates.Selected)
-                Return rowCount
+                Return Grid.Rows.GetRowCount(DataGridViewElementStates.Selected)
             End If
         Else
             Return Grid.SelectedRows.Count
@@ -438,8 +431,6 @@ Public Module clsDataSetUtility
     Dim ds As New DataSet
 
     Function JoinTables(ByVal LeftTable As DataTable, ByVal RightTable As DataTable, ByVal LeftColumn As String, ByVal RightColumn As String, ByVal JoinType As String) As DataTable
-        Dim Relat As DataRelation
-
         Dim LeftColumnName As String
         Dim RightColumnName As String
         Dim r As DataRow
@@ -451,11 +442,11 @@ Public Module clsDataSetUtility
         Dim col As DataColumn
 
         ds = New DataSet
-        Dim o As DataTable = LeftTable.Copy
-        Dim p As DataTable = RightTable.Copy
+        Dim LeftCopy As DataTable = LeftTable.Copy
+        Dim RightCopy As DataTable = RightTable.Copy
 
-        ds.Tables.Add(o)
-        ds.Tables.Add(p)
+        ds.Tables.Add(LeftCopy)
+        ds.Tables.Add(RightCopy)
 
         If RightTable.TableName = "" Then
             ' The name is set on the caller's table and stays after return. Table names become the
@@ -486,7 +477,6 @@ Public Module clsDataSetUtility
         Dim tbRight As DataTable
         Dim sLeftColumn As String
         Dim sRightColumn As String
-        Dim dsTemp As DataSet
 
 
         Dim LeftColumns As ArrayList
@@ -496,8 +486,8 @@ Public Module clsDataSetUtility
         ' up each table name there to copy column types, and ds is replaced right after.
         ResultTable = BuildTempTable()
         ' Only the tables this call added are taken out again; a FULL join does not reach the end.
-        If LeftTable.DataSet Is o.DataSet Then o.DataSet.Tables.Remove(LeftTable)
-        If RightTable.DataSet Is p.DataSet Then p.DataSet.Tables.Remove(RightTable)
+        If LeftTable.DataSet Is LeftCopy.DataSet Then LeftCopy.DataSet.Tables.Remove(LeftTable)
+        If RightTable.DataSet Is RightCopy.DataSet Then RightCopy.DataSet.Tables.Remove(RightTable)
 
         'Swap it if it's a RIGHT
         tbLeft = LeftTable
@@ -543,7 +533,6 @@ Public Module clsDataSetUtility
 
         ' IMPORTANT!
         ds = New DataSet ' Reset the DataSet
-        dsTemp = tbLeft.Copy.DataSet
         ds.Tables.Add(tbLeft.Copy)
         ds.Tables.Add(tbRight.Copy)
 
