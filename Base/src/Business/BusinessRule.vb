@@ -81,7 +81,7 @@ Public MustInherit Class BusinessRule
                     bIsEmpty = False
             End Select
             If bIsEmpty Then
-                AddBrokenRule(sTargetField.ToString & " is a required field")
+                AddBrokenRule(sTargetField & " is a required field")
             End If
         Next
         ' Rules added before this call also make the result False.
@@ -100,7 +100,7 @@ Public MustInherit Class BusinessRule
     End Sub
 
     Public Function GetBrokenRule(ByVal index As Integer) As String
-        Return CType(BrokenRules(index), String)
+        Return BrokenRules(index)
     End Function
 End Class
 

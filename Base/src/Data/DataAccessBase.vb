@@ -25,7 +25,7 @@ Public MustInherit Class DataAccessBase
     Public MustOverride Function ExecuteNonQueryTransactions(ByVal sSQL() As String) As Integer
 
     Public MustOverride Function ExecuteScalar(ByVal sSQL As String) As Long
-	Public MustOverride Function GetSchema(ByVal sSQL As String, ByRef sRestrictions() As String) As DataTable
+	Public MustOverride Function GetSchema(ByVal sCollectionName As String, ByRef sRestrictions() As String) As DataTable
 
 End Class
 

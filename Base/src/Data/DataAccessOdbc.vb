@@ -172,19 +172,19 @@ Public Class DataAccessOdbc
         End Try
     End Function
 
-    Public Overrides Function GetSchema(ByVal sSQL As String, ByRef sRestrictions() As String) As System.Data.DataTable
+    Public Overrides Function GetSchema(ByVal sCollectionName As String, ByRef sRestrictions() As String) As System.Data.DataTable
         Dim cn As OdbcConnection
 
         cn = CType(OpenConnection(), OdbcConnection)
         Try
             ' An empty name returns the list of available schema collections.
-            If Len(sSQL) > 0 Then
-                Return cn.GetSchema(sSQL, sRestrictions)
+            If Len(sCollectionName) > 0 Then
+                Return cn.GetSchema(sCollectionName, sRestrictions)
             Else
                 Return cn.GetSchema
             End If
         Catch ex As Exception
-            clsError.FormatErrorText(ex, sSQL)
+            clsError.FormatErrorText(ex, sCollectionName)
             Return Nothing
         Finally
             cn.Close()

@@ -112,9 +112,8 @@ Public Class DataAccessOleDb
             Return iRec
         Catch ex As Exception
             clsError.FormatErrorText(ex, sSQL)
-            ' False converts to 0, so failure here returns 0, not the -1 of the single-statement
-            ' overload.
-            Return False
+            ' Failure here returns 0, not the -1 of the single-statement overload.
+            Return 0
         Finally
             oConn.Close()
         End Try
