@@ -176,9 +176,9 @@ Public Class UserDGV
         ' DoDragDrop blocks until the drop finishes or is cancelled.
         If (e.Button And MouseButtons.Left) = MouseButtons.Left Then
             If Not IsCellOrRowHeader(e.X, e.Y) AndAlso rowIndexSrc >= 0 Then
-                Dim res As DragDropEffects = Me.DataGridView1.DoDragDrop(Me.DataGridView1.Rows(rowIndexSrc), DragDropEffects.None)
+                Me.DataGridView1.DoDragDrop(Me.DataGridView1.Rows(rowIndexSrc), DragDropEffects.None)
             ElseIf dragBoxSrc <> Rectangle.Empty AndAlso Not dragBoxSrc.Contains(e.X, e.Y) Then
-                Dim res As DragDropEffects = Me.DataGridView1.DoDragDrop(Me.DataGridView1.Rows(rowIndexSrc), DragDropEffects.Move)
+                Me.DataGridView1.DoDragDrop(Me.DataGridView1.Rows(rowIndexSrc), DragDropEffects.Move)
             End If
         End If
     End Sub
@@ -230,7 +230,6 @@ Public Class UserDGV
             Dim screenPos As Point = New Point(e.X, e.Y)
             ' Drag coordinates are in screen space and must be converted before HitTest.
             Dim clientPos As Point = Me.DataGridView1.PointToClient(screenPos)
-            Dim hitType As DataGridViewHitTestType = Me.DataGridView1.HitTest(clientPos.X, clientPos.Y).Type
             ' Only a drag from within this grid offers Move alone, and it is allowed only over
             ' cells and row headers.
             If IsCellOrRowHeader(clientPos.X, clientPos.Y) Then
@@ -242,7 +241,7 @@ Public Class UserDGV
         End If
     End Sub
 
-    Private Sub lstDragDrop_DragEnter(ByVal sender As Object, ByVal e As System.Windows.Forms.DragEventArgs) Handles DataGridView1.DragEnter
+    Private Sub dataGridView1_DragEnter(ByVal sender As Object, ByVal e As System.Windows.Forms.DragEventArgs) Handles DataGridView1.DragEnter
         If e.Data.GetDataPresent(DataFormats.FileDrop) Then
             ' The event is raised after Effect is set, so the host can still change it.
             e.Effect = DragDropEffects.All
@@ -250,7 +249,7 @@ Public Class UserDGV
         RaiseEvent DataGridView_DragEnter(sender, e)
     End Sub
 
-    Private Sub dgvDragDrop_DragDrop(ByVal sender As Object, ByVal e As System.Windows.Forms.DragEventArgs) Handles DataGridView1.DragDrop
+    Private Sub dataGridView1_DragDrop(ByVal sender As Object, ByVal e As System.Windows.Forms.DragEventArgs) Handles DataGridView1.DragDrop
         If e.Data.GetDataPresent(DataFormats.FileDrop) Then
             Dim files() As String = CType(e.Data.GetData(DataFormats.FileDrop), String())
             For i As Integer = 0 To files.Length - 1
@@ -266,8 +265,6 @@ Public Class UserDGV
         Dim clientPos As Point = Me.DataGridView1.PointToClient(New Point(e.X, e.Y))
         rowIndexTar = Me.DataGridView1.HitTest(clientPos.X, clientPos.Y).RowIndex
         If e.Effect = DragDropEffects.Move Then
-            Dim rowToMove As DataGridViewRow = TryCast(e.Data.GetData( _
-                GetType(DataGridViewRow)), DataGridViewRow)
             ' The row index recorded when the drag began is the source.
             MoveRow(Me.rowIndexSrc, Me.rowIndexTar)
         End If
@@ -310,16 +307,6 @@ Public Class UserDGV
         ' This must match the rectangle in RowPrePaint so the focus frame lines up with the
         ' gradient.
         Dim rowRect As New Rectangle(Me.DataGridView1.RowHeadersWidth, e.RowBounds.Top, Me.DataGridView1.Columns.GetColumnsWidth(DataGridViewElementStates.Visible) - Me.DataGridView1.HorizontalScrollingOffset + 1, e.RowBounds.Height)
-        Dim backBrush As SolidBrush = Nothing
-        Try
-            If (e.State And DataGridViewElementStates.Selected) = DataGridViewElementStates.Selected Then
-                backBrush = New SolidBrush(e.InheritedRowStyle.SelectionForeColor)
-            Else
-                backBrush = New SolidBrush(e.InheritedRowStyle.ForeColor)
-            End If
-        Finally
-            backBrush.Dispose()
-        End Try
         ' One focus frame is drawn around the whole current row, in place of the per-cell focus
         ' removed in RowPrePaint.
         If Me.DataGridView1.CurrentCellAddress.Y = e.RowIndex Then
