@@ -19,7 +19,7 @@ Public Class clsDataTable_To_XLS
         Dir_File.FilterIndex = 2
         Dir_File.RestoreDirectory = True
 
-        Dim i_NumberOfNewFilesNeeded As Integer
+        Dim i_NumberOfSheetsNeeded As Integer
 
         If Dir_File.ShowDialog() <> Windows.Forms.DialogResult.OK Then
             Exit Sub
@@ -45,8 +45,8 @@ Public Class clsDataTable_To_XLS
 
             ' One sheet per started block of 65,000 rows, e.g. 64,999 rows give 1 sheet and
             ' 130,000 give 3.
-            i_NumberOfNewFilesNeeded = CInt(Int(dt.Rows.Count / 65000)) + 1
-            If i_NumberOfNewFilesNeeded < 1 Then i_NumberOfNewFilesNeeded = 1
+            i_NumberOfSheetsNeeded = CInt(Int(dt.Rows.Count / 65000)) + 1
+            If i_NumberOfSheetsNeeded < 1 Then i_NumberOfSheetsNeeded = 1
 
             ' With no titles given, the DataTable column names are used, in column order.
             If sColumnTitles Is Nothing Then
@@ -70,7 +70,7 @@ Public Class clsDataTable_To_XLS
 
             ' Sheets are named by number, and both the cell writes and the [n$] inserts find them
             ' by that name.
-            For z As Integer = i_NumberOfNewFilesNeeded To 1 Step -1
+            For z As Integer = i_NumberOfSheetsNeeded To 1 Step -1
                 XLApp.AddSheet(z)
 
                 If sColumnTitles Is Nothing Then
@@ -101,7 +101,6 @@ Public Class clsDataTable_To_XLS
 
             Dim Provider, DriverId, FileType As String
             Provider = ""
-            DriverId = ""
             Dim InputFile = Dir_File.FileName
 
             Dim UID As String = "UID=;"
@@ -181,7 +180,7 @@ Public Class clsDataTable_To_XLS
                     End If
                 End If
 
-                For z As Integer = i_NumberOfNewFilesNeeded To 1 Step -1
+                For z As Integer = i_NumberOfSheetsNeeded To 1 Step -1
                     For i = 0 To UBound(sColumnTitles)
                         XLApp.MyWorkBook.Sheets(CStr(z)).Cells(1, i + 1).Font.Bold = True
                         XLApp.ColorInterior(1, (i + 1).ToString, 15)
@@ -249,13 +248,13 @@ Public Class clsDataTable_To_XLS
         Dim ra As Object
 
 
-        Dim i_NumberOfNewFilesNeeded As Integer
-        i_NumberOfNewFilesNeeded = CInt(Int(dt.Rows.Count / 65000)) + 1
-        If i_NumberOfNewFilesNeeded < 1 Then i_NumberOfNewFilesNeeded = 1
+        Dim i_NumberOfSheetsNeeded As Integer
+        i_NumberOfSheetsNeeded = CInt(Int(dt.Rows.Count / 65000)) + 1
+        If i_NumberOfSheetsNeeded < 1 Then i_NumberOfSheetsNeeded = 1
 
         If sColumnTitles Is Nothing Then
 
-            For z As Integer = i_NumberOfNewFilesNeeded To 1 Step -1
+            For z As Integer = i_NumberOfSheetsNeeded To 1 Step -1
                 XLApp.AddSheet(z)
 
                 ReDim Preserve sColumnTitles(0)
@@ -277,7 +276,7 @@ Public Class clsDataTable_To_XLS
 
         Else
 
-            For z As Integer = i_NumberOfNewFilesNeeded To 1 Step -1
+            For z As Integer = i_NumberOfSheetsNeeded To 1 Step -1
                 XLApp.AddSheet(z)
                 For i = 0 To UBound(sColumnTitles)
                     XLApp.MyWorkBook.Sheets(CStr(z)).Cells(1, i + 1) = sColumnTitles(i)

@@ -154,7 +154,6 @@ Imports System.IO
 
         ' The list starts with an empty line, so it begins below the previous header line.
         result &= vbCrLf
-        Dim comparer As New AsmComparer
 
         ' Display the results.
         Dim path As String

@@ -243,7 +243,6 @@ Public Class clsMainFormSettings
     ''' name, dt is left as it was.
     ''' </summary>
     Public Sub GetDtFromResource(ByRef dt As DataTable)
-        Dim enumerator As IDictionaryEnumerator
         Dim resrceRdrObj As Resources.ResXResourceReader
 
         Dim DtSrcPathStr As String = Application.UserAppDataPath
@@ -257,12 +256,11 @@ Public Class clsMainFormSettings
 
         resrceRdrObj = New Resources.ResXResourceReader _
         (DtSrcPathStr & dt.TableName & ".resx")
-        enumerator = resrceRdrObj.GetEnumerator()
         ' Enumerate resources
         Dim thisEntry As DictionaryEntry
         ' If several entries match, the last one read wins.
         For Each thisEntry In resrceRdrObj
-            If CStr(thisEntry.Key.ToString()) = dt.TableName Then
+            If thisEntry.Key.ToString() = dt.TableName Then
                 dt = CType(thisEntry.Value, DataTable)
             End If
         Next

@@ -37,14 +37,12 @@ Public Class clsUtil
     ''' Items must hold at least one value. An empty call throws on Items(0).
     ''' </summary>
     Public Shared Function Max(ByVal ParamArray Items() As Double) As Double
-        Dim MaxVal As Double, MaxLoc As Integer, Cnt As Integer
+        Dim MaxVal As Double, Cnt As Integer
         ' Assume first item is the largest.
         MaxVal = Items(0)
-        MaxLoc = 0
         For Cnt = 0 To Items.Length - 1
             If Items(Cnt) > MaxVal Then
                 MaxVal = Items(Cnt)
-                MaxLoc = Cnt
             End If
         Next
         Return MaxVal
@@ -54,14 +52,12 @@ Public Class clsUtil
     ''' Items must hold at least one value. An empty call throws on Items(0).
     ''' </summary>
     Public Shared Function Min(ByVal ParamArray Items() As Double) As Double
-        Dim MinVal As Double, MinLoc As Integer, Cnt As Integer
+        Dim MinVal As Double, Cnt As Integer
         ' Assume first item is the smallest.
         MinVal = Items(0)
-        MinLoc = 0
         For Cnt = 0 To Items.Length - 1
             If Items(Cnt) < MinVal Then
                 MinVal = Items(Cnt)
-                MinLoc = Cnt
             End If
         Next
         Return MinVal
@@ -144,37 +140,27 @@ Public Class clsUtil
     End Function
 
     Public Shared Function Date_yyyy_MM_dd_HH_m_ss(ByRef dDate As DateTime) As String
-        Dim sDate As String
         ' The minutes here are two digits on a 24-hour clock. The trip through current-culture
         ' text drops milliseconds.
-        sDate = Convert.ToDateTime(dDate.ToString).ToString("yyyy-MM-dd HH:mm:ss")
-        Return sDate
+        Return Convert.ToDateTime(dDate.ToString).ToString("yyyy-MM-dd HH:mm:ss")
     End Function
 
     Public Shared Function Date_yyyy_MM_dd(ByRef dDate As DateTime) As String
-        Dim sDate As String
-        sDate = Convert.ToDateTime(dDate.ToShortDateString.ToString).ToString("yyyy-MM-dd")
-        Return sDate
+        Return Convert.ToDateTime(dDate.ToShortDateString).ToString("yyyy-MM-dd")
     End Function
 
     Public Shared Function DateMM_dd_yyyy(ByRef dDate As DateTime) As String
-        Dim sDate As String
-        sDate = Convert.ToDateTime(dDate.ToString).ToString("MM-dd-yyyy")
-        Return sDate
+        Return Convert.ToDateTime(dDate.ToString).ToString("MM-dd-yyyy")
     End Function
 
     Public Shared Function Date_dd_MM_yy(ByRef dDate As DateTime) As String
-        Dim sDate As String
-        sDate = Convert.ToDateTime(dDate.ToString).ToString("dd-MM-yy")
-        Return sDate
+        Return Convert.ToDateTime(dDate.ToString).ToString("dd-MM-yy")
     End Function
 
     Public Shared Function Date_dd__MM__yyyy(ByRef dDate As DateTime) As String
-        Dim sDate As String
         ' In a custom format "/" is the culture's date separator. A culture that uses "-" or "."
         ' gets that separator instead.
-        sDate = DateTime.Parse(dDate.ToString(), System.Globalization.CultureInfo.CurrentCulture.DateTimeFormat).ToString("MM/dd/yyyy")
-        Return sDate
+        Return DateTime.Parse(dDate.ToString(), System.Globalization.CultureInfo.CurrentCulture.DateTimeFormat).ToString("MM/dd/yyyy")
     End Function
 
     Public Shared Function DateMMddyyyy(ByRef dDate As DateTime) As String
@@ -374,10 +360,8 @@ Public Class clsUtil
     ''' Nothing entry throws on Trim.
     ''' </summary>
     Public Shared Function RemoveEmptyStringInArray(ByRef OrigArray() As String) As String()
-        Dim vOutArr As Collection
         Dim Ary() As String
         Dim i As Integer
-        vOutArr = New Collection
         Ary = New String() {}
 
         For i = 0 To OrigArray.Length - 1
@@ -394,7 +378,6 @@ Public Class clsUtil
     ''' gives an empty array.
     ''' </summary>
     Public Shared Function DistinctStringInArray(ByRef OrigArray() As String) As String()
-        Dim vOutArr As New Collection
         Dim Ary(0) As String
         Dim arlOutput As New ArrayList
         Dim i As Integer
