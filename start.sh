@@ -5,12 +5,12 @@
 set -e
 DESIGN_FILE=${1:+$(readlink -f "$1")}
 cd "$(dirname "$0")"
-if [ ! -f 002_BatchDGN/src/bin/Debug/net48/BatchDGN.exe ] || [ ! -f stubs/ustation/bin/Debug/net48/ustation ]; then
-    dotnet build 002_BatchDGN/src/BatchDGN.vbproj -v q -nologo
+if [ ! -f BatchDGN/src/bin/Debug/net48/BatchDGN.exe ] || [ ! -f stubs/ustation/bin/Debug/net48/ustation ]; then
+    dotnet build BatchDGN/src/BatchDGN.vbproj -v q -nologo
     dotnet build stubs/ustation/ustation.vbproj -v q -nologo
 fi
 bash stubs/plotter.sh
 pkill -x ustation || true
 stubs/ustation/bin/Debug/net48/ustation $DESIGN_FILE &
-MONO_IOMAP=all MONO_WINFORMS_XIM_STYLE=disabled mono 002_BatchDGN/src/bin/Debug/net48/BatchDGN.exe
+MONO_IOMAP=all MONO_WINFORMS_XIM_STYLE=disabled mono BatchDGN/src/bin/Debug/net48/BatchDGN.exe
 kill %1
