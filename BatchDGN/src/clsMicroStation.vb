@@ -172,7 +172,7 @@ Public Class clsMicroStation
     '-------------------------------------------------------------------------------------------------------------------------------------------
     ' Sets the caption of a new MicroStation instance
     '-------------------------------------------------------------------------------------------------------------------------------------------
-    Public Sub test1()
+    Public Sub SetNewInstanceCaption()
         Dim ms As MicroStationDGN.Application
 
         ' Creates its own application object, separate from m_oMicroStation.
@@ -211,7 +211,7 @@ Public Class clsMicroStation
     '-------------------------------------------------------------------------------------------------------------------------------------------
     ' Extract text of a drawing
     '-------------------------------------------------------------------------------------------------------------------------------------------
-    Public Sub test4()
+    Public Sub ExtractText()
         Dim oElementScanCriteria As MicroStationDGN.ElementScanCriteria
         Dim oElements As MicroStationDGN.ElementEnumerator
 
@@ -235,7 +235,7 @@ Public Class clsMicroStation
     '-------------------------------------------------------------------------------------------------------------------------------------------
     ' activate print
     '-------------------------------------------------------------------------------------------------------------------------------------------
-    Public Sub test5()
+    Public Sub ActivatePrint()
         ' Key-ins run in this order, so the print settings are in place before the preview is
         ' refreshed.
         Me.m_oMicroStation.CadInputQueue.SendCommand("PRINT SYNCTOVIEW")
@@ -249,7 +249,7 @@ Public Class clsMicroStation
     '-------------------------------------------------------------------------------------------------------------------------------------------
     ' the fence test for the plot command
     '-------------------------------------------------------------------------------------------------------------------------------------------
-    Public Sub test6()
+    Public Sub FencePrint()
 
         If Me.m_oDesignFile.Fence.IsDefined And Me.m_oMicroStation.ActiveModelReference.Type = 1 Then ' msdModelTypeDrawing 'D-Modell
         ElseIf Me.m_oDesignFile.Fence.IsDefined And Me.m_oMicroStation.ActiveModelReference.Type = 0 Then ' msdModelTypeNormal  'E-Modell

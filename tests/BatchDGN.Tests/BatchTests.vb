@@ -106,7 +106,7 @@ Public Class BatchTests
         Dim oMicroStation As New Batch_DGN.clsMicroStation
         Assert.That(oMicroStation.StartOrAttach() AndAlso oMicroStation.OpenDesignFile(sFiles(0)), [Is].True)
         Using oDialogs As New DialogAnswerer
-            Assert.That(Keyins(Sub() oMicroStation.test6()), [Is].Empty)
+            Assert.That(Keyins(Sub() oMicroStation.FencePrint()), [Is].Empty)
             Assert.That(oDialogs.Texts, [Is].EqualTo({"Please Place a Fence Before Printing - 1"}))
         End Using
     End Sub
