@@ -12,8 +12,7 @@ Public Class clsDGV_to_XLS
     ''' </summary>
     Public Sub WriteDataGridViewToXLS_ODBC(ByRef dgv As System.Windows.Forms.DataGridView, Optional ByVal sColumnTitles() As String = Nothing)
 
-        Dim TheFile As IO.FileInfo
-        Dim iRows As Integer
+        Dim iSheets As Integer
         Dim XLApp As Base.clsExcel
 
 
@@ -46,10 +45,10 @@ Public Class clsDGV_to_XLS
 
             'now we have the XLApp object, create as many workbooks as we need
             'max lines = 65536
-            iRows = CInt(Int(dgv.Rows.Count - 1) / 65000) + 1
+            iSheets = CInt(Int(dgv.Rows.Count - 1) / 65000) + 1
             ' With an empty grid the quotient is -1/65000, which CInt rounds to 0, so one sheet is
             ' still created.
-            If iRows < 1 Then iRows = 1
+            If iSheets < 1 Then iSheets = 1
 
             ' Default titles are the header texts, in column order, so their cells are found by index.
             Dim bTitlesFromHeaders As Boolean = sColumnTitles Is Nothing
@@ -76,7 +75,7 @@ Public Class clsDGV_to_XLS
             Next
             CreateSQL = Mid(CreateSQL, 1, Len(CreateSQL) - 1)
 
-            For i As Integer = iRows To 1 Step -1
+            For i As Integer = iSheets To 1 Step -1
                 'add a sheet
                 XLApp.AddSheet(CStr(i))
                 If sColumnTitles Is Nothing Then
@@ -103,20 +102,17 @@ Public Class clsDGV_to_XLS
             GC.Collect()
             GC.WaitForPendingFinalizers()
             '---------------------------
-            Dim sUser As String = ""
-            Dim sPwd As String = ""
             Dim sDBq As String = d.FileName
-            Dim sDriver As String = "UID=;"
-            Dim sId As String = "PWD=;"
-            Dim sDriverClass As String = "DRIVER={Microsoft Excel Driver (*.xls)};"
-            Dim sId2 As String = ""
-            Dim sDriverClass2 As String = "DriverId=790;"
+            Dim sUID As String = "UID=;"
+            Dim sPWD As String = "PWD=;"
+            Dim sDriver As String = "DRIVER={Microsoft Excel Driver (*.xls)};"
+            Dim sDriverId As String = "DriverId=790;"
             Dim sReadOnly As String = "ReadOnly=FALSE;"
             sDBq = "DBQ=" & sDBq
 
             Dim cn As OdbcConnection = New OdbcConnection
 
-            cn.ConnectionString = "Provider=MSDASQL.1;" & sDriver & sId & sPwd & sDriverClass & sId2 & sDriverClass2 & sReadOnly & sDBq
+            cn.ConnectionString = "Provider=MSDASQL.1;" & sUID & sPWD & sDriver & sDriverId & sReadOnly & sDBq
 
             Dim insertSQL As String
             Dim RecordsCount As Integer = 0
@@ -193,7 +189,7 @@ Public Class clsDGV_to_XLS
                 End If
 
                 'bold the top row.
-                For i As Integer = iRows To 1 Step -1
+                For i As Integer = iSheets To 1 Step -1
                     For ii As Integer = 0 To UBound(sColumnTitles)
                         XLApp.MyWorkBook.Sheets(CStr(i)).Cells(1, ii + 1).Font.Bold = True
                         XLApp.ColorInterior(1, (ii + 1).ToString, 15)
@@ -221,24 +217,23 @@ Public Class clsDGV_to_XLS
     ''' leaves Excel visible.
     ''' </summary>
     Public Sub WriteDataGridViewToXLS_COM(ByRef dgv As System.Windows.Forms.DataGridView, Optional ByVal sColumnTitles() As String = Nothing)
-        Dim RowCount As Integer
         Dim XLApp As New Base.clsExcel
-        Dim bExcelFoud As Integer
-        Dim iRows As Integer
+        Dim iExcelFound As Integer
+        Dim iSheets As Integer
 
 
         'This method writes data to excel from a datagridview
         'first find out if excel is open, only open one instance of excel
-        bExcelFoud = XLApp.IsProcessRunning("excel")
+        iExcelFound = XLApp.IsProcessRunning("excel")
         ' A running Excel is reused with a new workbook; otherwise a new instance is started.
-        If bExcelFoud > 0 Then
+        If iExcelFound > 0 Then
             If (XLApp.ConnectToExcel(True, True, False, True) < 1) Then
                 MsgBox("Cannot connect to Excel!")
                 Exit Sub
             Else
                 XLApp.AddWorkbook()
             End If
-        ElseIf bExcelFoud = 0 Then
+        ElseIf iExcelFound = 0 Then
             System.Windows.Forms.Application.DoEvents()
             If (XLApp.StartExcel(True, True, False) = False) Then
                 MsgBox("Cannot connect to Excel!")
@@ -250,12 +245,12 @@ Public Class clsDGV_to_XLS
 
         'now we have the XLApp object, create as many workbooks as we need
         'max lines = 65536
-        iRows = CInt(Int((dgv.Rows.Count) / 65000)) + 1
-        If iRows < 1 Then iRows = 1
+        iSheets = CInt(Int((dgv.Rows.Count) / 65000)) + 1
+        If iSheets < 1 Then iSheets = 1
 
 
         If sColumnTitles Is Nothing Then
-            For i As Integer = iRows To 1 Step -1
+            For i As Integer = iSheets To 1 Step -1
                 'add a sheet
                 XLApp.AddSheet(CStr(i))
                 ' Resetting to one slot on each sheet pass rebuilds the titles from scratch, so
@@ -278,7 +273,7 @@ Public Class clsDGV_to_XLS
                 Next
             Next
         Else
-            For i As Integer = iRows To 1 Step -1
+            For i As Integer = iSheets To 1 Step -1
                 'add a sheet
                 XLApp.AddSheet(CStr(i))
                 For ii As Integer = 0 To UBound(sColumnTitles)
@@ -338,29 +333,28 @@ Public Class clsDGV_to_XLS
     ''' range adds no link.
     ''' </summary>
     Public Sub WriteDataGridViewToXLS_COM(ByRef dgv As System.Windows.Forms.DataGridView, ByVal iLinkOnColumn1 As Integer, ByVal iLinkOnColumn2 As Integer, Optional ByVal sColumnTitles() As String = Nothing)
-        Dim RowCount As Integer
         Dim XLApp As New Base.clsExcel
-        Dim bExcelFoud As Integer
-        Dim iRows As Integer
+        Dim iExcelFound As Integer
+        Dim iSheets As Integer
 
 
         'This method writes data to excel from a datagridview
         'first find out if excel is open, only open one instance of excel
-        bExcelFoud = XLApp.IsProcessRunning("excel")
+        iExcelFound = XLApp.IsProcessRunning("excel")
         ' More than one running Excel aborts the export. Exactly one is reused with a new
         ' workbook, and none starts a new instance.
-        If bExcelFoud > 1 Then
+        If iExcelFound > 1 Then
             MsgBox("You have multiple Excel sessions open!" & vbCrLf & "Please close the extra Excel sessions and try again!")
             Exit Sub
         End If
-        If bExcelFoud = 1 Then
+        If iExcelFound = 1 Then
             If (XLApp.ConnectToExcel(True, True, False, True) <> 1) Then
                 MsgBox("Cannot connect to Excel!")
                 Exit Sub
             Else
                 XLApp.AddWorkbook()
             End If
-        ElseIf bExcelFoud = 0 Then
+        ElseIf iExcelFound = 0 Then
             System.Windows.Forms.Application.DoEvents()
             If (XLApp.StartExcel(True, True, False) = False) Then
                 MsgBox("Cannot connect to Excel!")
@@ -372,12 +366,12 @@ Public Class clsDGV_to_XLS
 
         'now we have the XLApp object, create as many workbooks as we need
         'max lines = 65536
-        iRows = CInt(Int((dgv.Rows.Count) / 65000)) + 1
-        If iRows < 1 Then iRows = 1
+        iSheets = CInt(Int((dgv.Rows.Count) / 65000)) + 1
+        If iSheets < 1 Then iSheets = 1
 
 
         If sColumnTitles Is Nothing Then
-            For i As Integer = iRows To 1 Step -1
+            For i As Integer = iSheets To 1 Step -1
                 'add a sheet
                 XLApp.AddSheet(CStr(i))
                 ReDim Preserve sColumnTitles(0)
@@ -398,7 +392,7 @@ Public Class clsDGV_to_XLS
                 Next
             Next
         Else
-            For i As Integer = iRows To 1 Step -1
+            For i As Integer = iSheets To 1 Step -1
                 'add a sheet
                 XLApp.AddSheet(CStr(i))
                 For ii As Integer = 0 To UBound(sColumnTitles)
