@@ -3,7 +3,6 @@ Option Explicit On
 
 Imports System.IO
 Imports Base
-Imports MSDGNOBJECTSLib
 Imports Microsoft.VisualBasic.FileIO 'used for "RecycleBin.FileSystem.DeleteFile"
 Imports Batch_DGN.clsPrint
 Imports System.Collections.Generic
@@ -104,7 +103,6 @@ Partial Public Class Form1
                 Exit Sub
             End If
 
-            dtAllFiles = Nothing
             ' Nothing means an error message has already been shown.
             dtAllFiles = ReadCellsFromExcelFile()
 
@@ -177,7 +175,6 @@ Partial Public Class Form1
                     Exit Sub
                 End If
             Else
-                'T16
                 If Len(Me.txtScale.Text) = 0 Then
                     ' The scale box is disabled while scale to fit is on, so it is only given a
                     ' value here when empty and never left blank.
@@ -574,7 +571,7 @@ Partial Public Class Form1
         ResetsInterface()
     End Sub
 
-    Private Sub RecursiveSearch(ByVal sPath As String, ByVal strPattern As String, ByRef m_sAllFileNames As String())
+    Private Sub RecursiveSearch(ByVal sPath As String, ByVal strPattern As String, ByRef sAllFileNames As String())
         Dim sDirs As String()
         Dim sFiles As String()
         Dim NewFiles As clsFileInfoEx = Nothing
@@ -599,13 +596,13 @@ Partial Public Class Form1
 
                 ' Grows the array by one slot per file, copying it each time, so the last index is
                 ' always the new file.
-                ReDim Preserve m_sAllFileNames(0 To m_sAllFileNames.Length)
-                m_sAllFileNames(m_sAllFileNames.Length - 1) = fi.DirectoryName & "\" & fi.Name
+                ReDim Preserve sAllFileNames(0 To sAllFileNames.Length)
+                sAllFileNames(sAllFileNames.Length - 1) = fi.DirectoryName & "\" & fi.Name
             Next
 
             If chkUseSubFolders.CheckState = CheckState.Checked Then
                 For Each FoundDir As String In sDirs
-                    RecursiveSearch(FoundDir, strPattern, m_sAllFileNames)
+                    RecursiveSearch(FoundDir, strPattern, sAllFileNames)
                 Next
             End If
         Catch
@@ -632,12 +629,12 @@ Partial Public Class Form1
     End Sub
 
     Private Sub Spooling()
-        Dim bRet As Int32
+        Dim iCopies As Int32
 
         If File.Exists(m_sSpoolPath & m_sSplicedFileName) Then
-            bRet = 1
+            iCopies = 1
             ' A file the printer did not take is kept.
-            If SendFileToPrinter(Me.lstPlotDevices.Text, m_sSpoolPath & m_sSplicedFileName, bRet) = False Then Exit Sub
+            If SendFileToPrinter(Me.lstPlotDevices.Text, m_sSpoolPath & m_sSplicedFileName, iCopies) = False Then Exit Sub
 
             ' Forces finalization so handles held by released objects are freed before the spool
             ' file is deleted.

@@ -361,7 +361,6 @@ Public Class clsBatch
     Public Function StartBatchZip(ByRef dgv As DataGridView, ByRef TabFileSelection As TabControl) As Boolean
         Dim dr As DataRow
         Dim sFiles() As String
-        Dim sNewFile As String
         Dim i As Integer
         Dim sError As String
 
@@ -398,7 +397,6 @@ Public Class clsBatch
                     Exit For
                 End If
 
-                sNewFile = sConvertedFileLocation & System.IO.Path.GetFileNameWithoutExtension(dr("Path and File Name").ToString())
                 dr("Status") = "Zipping..."
                 Application.DoEvents()
 
