@@ -70,11 +70,11 @@ Partial Public Class Form1
 
         'sets type of object passed to the proc
         Dim c As Control = DirectCast(Caller, Control)
-        Dim g As Drawing2D.LinearGradientBrush
+        Dim oBrush As Drawing2D.LinearGradientBrush
 
         'Create Gradient Brush object 
         '(with it's size set to the callers drawing rectangle target)
-        g = New Drawing2D.LinearGradientBrush _
+        oBrush = New Drawing2D.LinearGradientBrush _
         (c.DisplayRectangle, UpperColor, LowerColor, _
          Drawing2D.LinearGradientMode.Vertical)
 
@@ -82,10 +82,10 @@ Partial Public Class Form1
         Dim gfx As Graphics = c.CreateGraphics()
 
         'convert to brush and fill
-        gfx.FillRectangle(g, c.DisplayRectangle)
+        gfx.FillRectangle(oBrush, c.DisplayRectangle)
 
         'cleanup
-        g.Dispose()
+        oBrush.Dispose()
         gfx.Dispose()
 
     End Sub

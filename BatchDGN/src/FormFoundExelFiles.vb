@@ -8,8 +8,7 @@ Partial Public Class FormFoundExelFiles
 
         ' Add any initialization after the InitializeComponent() call.
         Dim i As Integer
-        Dim theSheets() As Object
-        Dim vTest As Object = Nothing
+        Dim theWorkbooks() As Object
 
 
         If m_cExcel.ConnectToExcel(True, True, True, True) <> 1 Then
@@ -17,13 +16,11 @@ Partial Public Class FormFoundExelFiles
             Exit Sub
         End If
 
-        theSheets = m_cExcel.GetAllWorkbooks
+        theWorkbooks = m_cExcel.GetAllWorkbooks
 
-        For i = LBound(theSheets) To UBound(theSheets)
-            vTest = UCase(theSheets(i).Name)
-
-            If vTest <> "PERSONAL.XLS" Then
-                ListBox1.Items.Add(theSheets(i).Path & "\" & theSheets(i).Name)
+        For i = LBound(theWorkbooks) To UBound(theWorkbooks)
+            If UCase(theWorkbooks(i).Name) <> "PERSONAL.XLS" Then
+                ListBox1.Items.Add(theWorkbooks(i).Path & "\" & theWorkbooks(i).Name)
             End If
         Next i
     End Sub

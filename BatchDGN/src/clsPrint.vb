@@ -13,9 +13,8 @@ Public Class clsPrint
     ''' <remarks></remarks>
     Public Shared m_sSpoolPath As String = IO.Path.Combine(System.IO.Path.GetTempPath, "spool\")
     ''' <summary>
-    ''' Prefix of every spliced file. DeleteSplicedFiles searches for the same text as a literal,
-    ''' and SpliceFiles skips any path containing it so the spliced file is never appended into
-    ''' itself. Change all three together.
+    ''' Prefix of every spliced file. DeleteSplicedFiles searches for it, and SpliceFiles skips any
+    ''' path containing it so the spliced file is never appended into itself.
     ''' </summary>
     Private Shared m_sSplicedFilePattern As String = "$__TEMP__oo"
     Private Shared m_sSplicedFileName As String
@@ -217,7 +216,7 @@ Public Class clsPrint
             If Not IO.Directory.Exists(m_sSpoolPath) Then
                 IO.Directory.CreateDirectory(m_sSpoolPath)
             Else
-                For Each s As String In IO.Directory.GetFiles(Base.clsUtil.Path_FixTrailingSeparator(m_sSpoolPath, ""), "$__TEMP__oo*.plt")
+                For Each s As String In IO.Directory.GetFiles(Base.clsUtil.Path_FixTrailingSeparator(m_sSpoolPath, ""), m_sSplicedFilePattern & "*.plt")
                     IO.File.Delete(s)
                 Next
             End If
@@ -356,7 +355,6 @@ Public Class clsPrint
 
 #Region "Print Graphics"
     Public Shared Function PrintGraphics(ByVal sPathFileNameExt As String, ByVal sPrinterName As String, ByVal sPaperName As String, ByVal bLandscape As Boolean) As Boolean
-        Dim PageSetupDialogBox As PageSetupDialog
         Dim R As Int32
         Dim PaperSize As PaperSize
 
@@ -368,8 +366,6 @@ Public Class clsPrint
             AddHandler PrintDocument1.PrintPage, AddressOf GraphicPrint
 
             PrintDocument1.PrinterSettings.PrinterName = sPrinterName
-            PageSetupDialogBox = New PageSetupDialog
-
             ' The paper is matched by its PaperKind name, e.g. "A4". The last match wins, and with
             ' no match the printer's default paper stays.
             For R = 0 To PrintDocument1.PrinterSettings.PaperSizes.Count - 1
